@@ -1,0 +1,183 @@
+Imports System
+Imports System.Text
+Imports System.Runtime.InteropServices
+Imports System.Configuration
+
+''' <summary>
+''' Builds the comma-separated list of paths disallowed for the wildcard user-agent in a site's
+''' robots file.
+''' </summary>
+Public Class clsRobots
+    Public Event DisplayURL(ByVal url As String, ByVal state As Boolean)
+
+    Private m_siteRoot As String
+    Private m_robotFileName As String
+    Private m_site As Integer
+
+    Private m_strConnect As String
+
+
+    Private m_strWindows_Username As String
+    Private m_strWindows_Password As String
+    Private m_strWindows_Domain As String
+    Private m_bolWindowsAuth As Boolean
+
+    ' Set up the robots 
+    Public Sub New(ByVal SiteRoot As String, _
+                   ByVal RobotFileName As String, _
+                   ByVal recid As Integer, _
+                   ByVal Windows_Username As String, _
+                    ByVal Windows_Password As String, _
+                    ByVal Windows_Domain As String, _
+                    ByVal WindowsAuth As Boolean)
+
+        m_strConnect = databaseConnection
+
+        m_site = recid
+
+        ' SiteRoot must not be empty. The trailing slash makes root plus file name one path, so
+        ' "site" and "robots.txt" give "site/robots.txt".
+        If SiteRoot.Substring(SiteRoot.Length - 1, 1) = "/" Then
+            m_siteRoot = SiteRoot
+        Else
+            m_siteRoot = SiteRoot + "/"
+        End If
+        m_robotFileName = RobotFileName
+        m_strWindows_Username = Windows_Username
+        m_strWindows_Password = Windows_Password
+        m_strWindows_Domain = Windows_Domain
+        m_bolWindowsAuth = WindowsAuth
+    End Sub
+
+    ''' <summary>
+    ''' Returns the site's userobots value, or 0 when the query reports an error. The site's row
+    ''' must exist, because row 0 is read without a count check.
+    ''' </summary>
+    Private Function useRobots() As Integer
+
+        Dim strError As String = ""
+
+        Dim intSelected As Integer = 0
+
+        Dim dt As System.Data.DataTable
+
+        Dim strSQL = "SELECT userobots FROM tblDefineSite WHERE recid = " & m_site
+
+        dt = dbHelper.DataTable(strSQL)
+        strError = dbHelper.errorMessage
+
+        If strError = "" Then
+            intSelected = dt.Rows(0)("userobots")
+        Else
+            ' Errors are logged only when loggingState is the string "true", both to the table and
+            ' to error_<site>.txt in the current directory.
+            If loggingState = "true" Then
+                Dim o_determineLogging As New clsLogTable
+                o_determineLogging.AddToTable("Error in getting configuration [clsRobots, UserRobots]", strError)
+                Dim l As New clsLogToTextFile
+                l.AddText("Error in getting configuration [clsRobots, UserRobots] " & strError & vbCrLf, CurDir() & "\error_" & m_site & ".txt")
+
+            End If
+        End If
+
+        Return intSelected
+
+    End Function
+
+    Public Function LoadRobots() As String
+        ' Opens the robot.txt file
+        ' determines which disallows are part of the user-agent
+        ' builds a Sub string of the disallow directories
+
+
+
+        If useRobots() <> 1 Then
+            ' Any value other than 1 turns robots handling off and yields an empty list.
+            Return ""
+        End If
+
+
+        ' Instantiate Win32Wininet to perform text extraction from URLs.
+        Dim w As clsGetURL = New clsGetURL(m_strWindows_Username, m_strWindows_Password, m_strWindows_Domain, m_bolWindowsAuth)
+        ' Open robots.txt file and get the text to determine if we have
+        ' to run or not for this User-Agent i.e. *
+
+
+        Dim disallowedstrings As String = ""
+
+        Dim strError As String = ""
+
+        Dim str As String = ""
+
+        Dim lines() As String
+
+        Dim num As Integer
+
+        Dim robotsFound As Boolean
+        Dim foundMatch As Boolean
+
+
+        ' Grab robots.txt file
+        str = w.getPage(m_siteRoot + m_robotFileName, "", "site map crawler", m_site)
+        strError = w.ErrorMessage
+        ' A fetch error is only reported; whatever text came back is still parsed.
+        If strError <> "" Then
+            RaiseEvent DisplayURL("Error : " & m_siteRoot & m_robotFileName & " " & strError, False)
+        End If
+        If str <> "" Then
+            robotsFound = True
+            ' Splits on line feed only; the Trim calls below remove the carriage return left by
+            ' CRLF endings.
+            lines = str.Split(ChrW(10))
+            num = lines.GetUpperBound(0)
+            For Each s As String In lines
+
+                ' Group detection skips blank lines and any line containing "#".
+                If s.Trim <> "" And s.IndexOf("#") = -1 Then
+                    Dim ifirst As Integer = s.ToLower.IndexOf("user-agent")
+
+                    Dim iseconcd As Integer = s.IndexOf("*")
+
+                    ' foundMatch carries across lines: a user-agent line containing "*" opens the
+                    ' group, and any other user-agent line closes it.
+                    If s.ToLower.IndexOf("user-agent") >= 0 And s.IndexOf("*") >= 0 Then
+                        foundMatch = True
+                    End If
+                    If s.ToLower.IndexOf("user-agent") >= 0 And s.IndexOf("*") = -1 Then
+                        foundMatch = False
+                    End If
+
+                End If
+
+                ' Inside the group the word disallow, in any case, and every colon are stripped,
+                ' so "Disallow: /private/" adds "/private/".
+                If foundMatch AndAlso s.ToLower.IndexOf("user-agent") = -1 Then
+                    Dim matchstring As String = System.Text.RegularExpressions.Regex.Replace(s, "disallow", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                    matchstring = System.Text.RegularExpressions.Regex.Replace(matchstring, ":", "")
+                    If matchstring.Trim <> "" Then
+                        disallowedstrings = disallowedstrings + "," + matchstring.Trim()
+                    End If
+
+
+                End If
+
+            Next s
+        Else
+            robotsFound = False
+        End If
+
+        ' Each entry was added with a leading comma, so only the first needs removing; "/a" and
+        ' "/b" end as "/a,/b".
+        If disallowedstrings <> "" Then
+            If disallowedstrings.Substring(0, 1) = "," Then
+                disallowedstrings = disallowedstrings.Substring(1)
+            End If
+        End If
+
+
+        Return disallowedstrings
+
+    End Function
+
+
+End Class

@@ -4,17 +4,17 @@ Option Strict On
 ''' Holds process-wide shared settings and fixed display names. The shared fields keep their default
 ''' values (Nothing, False, 0) until something assigns them.
 ''' </summary>
-Public Class Globals
+Public Module Globals
 
     Public Const other As String = "OTHER"
     Public Const XMLSITEMAP As String = "xmlsitemap_"
     Public Const HTMLSITEMAP As String = "htmlsitemap_"
 
-    Public Shared registered As Boolean
-    Public Shared databaseConnection As String
-    Public Shared isSQLServer As Boolean
-    Public Shared loggingState As String
-    Public Shared attributeNumber As Integer
+    Public registered As Boolean
+    Public databaseConnection As String
+    Public isSQLServer As Boolean
+    Public loggingState As String
+    Public attributeNumber As Integer
 
     ' holds a list of names for the syncsort sort order, used in forms and reports
     Public Structure structSortOrder
@@ -39,7 +39,7 @@ Public Class Globals
     ''' builds a Jet string for the file named by pg_databasename, resolved against the current
     ''' working directory. So the result changes if that directory changes.
     ''' </summary>
-    Public Shared ReadOnly Property connection() As String
+    Public ReadOnly Property connection() As String
         Get
             'Parses the connection string and returns a string
             Dim strConnect As String
@@ -58,7 +58,7 @@ Public Class Globals
     '
     ' returns the names of the sort orders
     '
-    Public Shared ReadOnly Property sortorder() As structSortOrder
+    Public ReadOnly Property sortorder() As structSortOrder
         Get
             ' A new structure is filled on each call, so callers always get all four names.
             Dim objSortOrder As New structSortOrder
@@ -72,7 +72,7 @@ Public Class Globals
     '
     ' returns the names of the format types
     '
-    Public Shared ReadOnly Property formatTypeNames() As structFormattype
+    Public ReadOnly Property formatTypeNames() As structFormattype
         Get
             Dim objFormatType As New structFormattype
             objFormatType.strFormatType0 = "Default Vertical List"
@@ -87,7 +87,7 @@ Public Class Globals
     ''' Win32s, the 9x family and NT 5.1/5.2 get 10. NT 3/4, NT 5.0 and Windows CE get 11. NT 6 and
     ''' later, and unknown platforms, get 21.
     ''' </summary>
-    Public Shared ReadOnly Property GetAttributeNumber() As Integer
+    Public ReadOnly Property GetAttributeNumber() As Integer
         Get
             '
             ' returns the box attribute number to be used for the seperator lines (depends on the
@@ -136,4 +136,4 @@ Public Class Globals
         End Get
     End Property
 
-End Class
+End Module

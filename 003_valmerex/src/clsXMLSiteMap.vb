@@ -194,7 +194,7 @@ Public Class clsXMLSiteMap
                 RaiseEvent DisplayURL(objXMLIndexeCreator.MessageCreateSingleXML, True)
             End If
 
-            If intFTPSiteMap = 1 Then
+            If intFTPSiteMap = 1 And objXMLIndexeCreator.SaveXMLError = "" Then
 
                 Dim tmpBool As Boolean = True
                 ' Both checks look only at the main sitemap file. The upload runs only if both

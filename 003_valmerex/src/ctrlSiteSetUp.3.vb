@@ -545,7 +545,7 @@ Partial Public Class ctrlSiteSetUp
         Dim state As Boolean
         Dim def As New clsDefineSite
 
-        state = def.CategoriesGet(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        state = def.GetCategories(Convert.ToInt16(lblSiteRecid.Text.ToString))
 
         txtSortCategories.Visible = state
         lblSortCategories.Visible = state

@@ -33,7 +33,7 @@ Partial Public Class ctrlSiteSetUp
         strError = clsXMLSitemap.getError()
         ' The site name is looked up whether or not creation failed, so both the success and the
         ' error message can name the site.
-        Dim strSiteName As String = clsSite.get_SiteName(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        Dim strSiteName As String = clsSite.SiteName(Convert.ToInt16(lblSiteRecid.Text.ToString))
         If strError = "" Then
             MessageBox.Show("XML Site map created for '" & strSiteName & "'", "Message")
         Else

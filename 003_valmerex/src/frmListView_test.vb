@@ -69,7 +69,7 @@ Public Class frmListView_test
         ' Display grid lines.
         listView1.GridLines = True
         ' Sort the items in the list in ascending order.
-        listView1.Sorting = SortOrder.Ascending
+        listView1.Sorting = System.Windows.Forms.SortOrder.Ascending
 
         ' Create three items and three sets of subitems for each item.
         Dim item1 As New ListViewItem("item1", 0)

@@ -408,7 +408,7 @@ Public Class frmMain
         CtrlInstructions.Visible = False
 
         Dim oSite As New clsDefineSite
-        site_id = oSite.get_RecId(sitename)
+        site_id = oSite.RecId(sitename)
 
         ' The setup control receives the record id through label text. Both labels must be set
         ' before RefreshData reads them.
@@ -428,7 +428,7 @@ Public Class frmMain
             MessageBox.Show("Cannot delete site in Trial version", "Trial version")
         Else
             oSite = New clsDefineSite
-            site_id = oSite.get_RecId(sitename)
+            site_id = oSite.RecId(sitename)
             ' The recid is looked up before the site row is deleted, because the lookup goes by
             ' name and the links are then removed by that id.
             oSite.DeleteSite(sitename, site_id)

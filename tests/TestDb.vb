@@ -1,0 +1,55 @@
+Imports System.Data.SqlClient
+Imports valmerex
+
+''' <summary>
+''' The database the tests share: the SQL Server stand-in that tests/run.sh starts on the address
+''' in app.config. Reset empties the tables the jobs write; the seed tables stay.
+''' </summary>
+Public Module TestDb
+
+    Private ReadOnly DataTables As String() = {"tblIndex", "tblFolderAlias", "tblLogText", "tblCheck", "tblfilenamesxml", "tblfilenameshtml", "tblDefineSite"}
+
+    Public Sub Reset()
+        Globals.databaseConnection = Globals.connection
+        Globals.isSQLServer = True
+        Globals.loggingState = "true"
+        Globals.attributeNumber = 21
+        For Each table As String In DataTables
+            Exec("DELETE FROM " & table)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Creates "New Site" as the site manager does, renames it and returns its id.
+    ''' </summary>
+    Public Function NewSite(Optional ByVal name As String = "Test Site") As Integer
+        Dim site As New clsDefineSite
+        site.CreateSite()
+        Exec("UPDATE tblDefineSite SET sitename = @p0 WHERE sitename = 'New Site'", name)
+        Return site.RecId(name)
+    End Function
+
+    Public Function Exec(ByVal sql As String, ParamArray values As Object()) As Integer
+        Using conn As New SqlConnection(Globals.connection), cmd As New SqlCommand(sql, conn)
+            For i As Integer = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            conn.Open()
+            Return cmd.ExecuteNonQuery()
+        End Using
+    End Function
+
+    Public Function Query(ByVal sql As String, ParamArray values As Object()) As DataTable
+        Using conn As New SqlConnection(Globals.connection), cmd As New SqlCommand(sql, conn)
+            For i As Integer = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            Dim table As New DataTable
+            Using adapter As New SqlDataAdapter(cmd)
+                adapter.Fill(table)
+            End Using
+            Return table
+        End Using
+    End Function
+
+End Module

@@ -90,12 +90,16 @@ Public Class XmlSiteMapTests
         Assert.Equal(pages.OrderBy(Function(p) p).ToArray(), locs.OrderBy(Function(p) p).ToArray())
 
         ' clsValidateXML reads pg_xmlschema from the working folder, where the program keeps it.
-        System.IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sitemap.xsd"), Path.Combine(CurDir(), ConfigurationManager.AppSettings("pg_xmlschema")), True)
+        Dim schema As String = Path.Combine(CurDir(), ConfigurationManager.AppSettings("pg_xmlschema"))
+        If Not System.IO.File.Exists(schema) Then
+            System.IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sitemap.xsd"), schema)
+        End If
         Assert.Equal("", New clsValidateXML().validateXML(folder & "\sitemap.xml"))
         Assert.Empty(SchemaErrors(file))
 
         Dim registered As DataTable = TestDb.Query("SELECT filename FROM tblfilenamesxml WHERE site_id = @p0", site)
         Assert.Equal(folder & "\sitemap.xml", registered.Rows.Cast(Of DataRow)().Single()("filename").ToString())
+        Directory.Delete(folder, True)
     End Sub
 
     <Fact>
@@ -135,6 +139,7 @@ Public Class XmlSiteMapTests
         Using zipped As New GZipStream(System.IO.File.OpenRead(Path.Combine(folder, "sitemap_2.xml.gz")), CompressionMode.Decompress), reader As New StreamReader(zipped)
             Assert.Equal(System.IO.File.ReadAllText(Path.Combine(folder, "sitemap_2.xml")), reader.ReadToEnd())
         End Using
+        Directory.Delete(folder, True)
     End Sub
 
 End Class

@@ -7,16 +7,22 @@ cd "$repo"
 dotnet build stubs/sqlserver/sqlserver.vbproj -nologo -v q || exit 1
 dotnet build tests/tests.vbproj -nologo -v q || exit 1
 
+# The port must be the one in tests/app.config; the evaluation record starts fresh in $work.
+port=${SQLPORT:-14330}
+display=${TEST_DISPLAY:-97}
 work=$(mktemp -d)
-Xvfb :97 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+export XDG_CONFIG_HOME="$work/config"
+Xvfb :$display -screen 0 1280x1024x24 >/dev/null 2>&1 &
 xvfb=$!
-dotnet stubs/sqlserver/bin/Debug/net10.0/sqlserver.dll 14330 "$work/valmerex.db" 003_valmerex/src/valmerex_schema.sql >"$work/sqlserver.log" 2>&1 &
+disown
+dotnet stubs/sqlserver/bin/Debug/net10.0/sqlserver.dll $port "$work/valmerex.db" 003_valmerex/src/valmerex_schema.sql >"$work/sqlserver.log" 2>&1 &
 sql=$!
-for i in $(seq 1 50); do (echo >/dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 0.2; done
+disown
+for i in $(seq 1 50); do (echo >/dev/tcp/127.0.0.1/$port) 2>/dev/null && break; sleep 0.2; done
 
 runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net4*/ | tail -1)
 cd "$work"
-DISPLAY=:97 MONO_IOMAP=all mono "$runner/xunit.console.exe" "$repo/tests/bin/Debug/net48/tests.dll" -parallel none -noshadow "$@" | tee "$work/xunit.log"
+DISPLAY=:$display MONO_IOMAP=all mono "$runner/xunit.console.exe" "$repo/tests/bin/Debug/net48/tests.dll" -parallel none -noshadow "$@" | tee "$work/xunit.log"
 rc=${PIPESTATUS[0]}
 
 kill "$sql" "$xvfb" 2>/dev/null

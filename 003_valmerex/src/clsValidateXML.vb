@@ -21,9 +21,6 @@ Public Class clsValidateXML
         settings.IgnoreComments = True
 
 
-        Dim reader1 = XmlReader.Create(XMLFileName, settings)
-
-
         Dim schemas As XmlSchemaSet = New XmlSchemaSet()
 
         Try
@@ -39,6 +36,8 @@ Public Class clsValidateXML
 
         End Try
 
+        Dim reader1 = XmlReader.Create(XMLFileName, settings)
+
         Dim reader As XmlTextReader = New XmlTextReader(XMLFileName)
         Try
 
@@ -49,7 +48,10 @@ Public Class clsValidateXML
 
         Catch ex As Xml.XmlException
             err_message = "Validation error : " & ex.Message & "LineNumber = " & ex.LineNumber.ToString & " LinePosition = " & ex.LinePosition.ToString
+        Catch ex As XmlSchemaException
+            err_message = "Validation error : " & ex.Message & "LineNumber = " & ex.LineNumber.ToString & " LinePosition = " & ex.LinePosition.ToString
         End Try
+        reader1.Close()
 
         validateXML = err_message
     End Function

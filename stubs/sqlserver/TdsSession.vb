@@ -43,7 +43,7 @@ Public Class TdsSession
     Public Sub Run()
         Try
             Do
-                Dim status As Byte
+                Dim status As Byte = 0
                 Dim message As Byte() = ReadMessage(status)
                 ' Bit 0x08: the client's pool reuses the connection; only the SET options reset.
                 If (status And 8) <> 0 Then m_options.Clear()

@@ -2,7 +2,6 @@ Imports System.Configuration
 Imports System.IO
 Imports System.IO.Compression
 Imports System.Xml
-Imports System.Xml.Schema
 Imports valmerex
 Imports Xunit
 
@@ -38,19 +37,15 @@ Public Class XmlSiteMapTests
     End Function
 
     ''' <summary>
-    ''' Errors of a real schema check of the file against sitemap.xsd.
+    ''' What "Validate XML Site Map" says of the file. clsValidateXML reads pg_xmlschema from the
+    ''' working folder, where the program keeps it.
     ''' </summary>
-    Private Shared Function SchemaErrors(ByVal file As String) As List(Of String)
-        Dim errors As New List(Of String)
-        Dim settings As New XmlReaderSettings
-        settings.Schemas.Add(NS, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sitemap.xsd"))
-        settings.ValidationType = ValidationType.Schema
-        AddHandler settings.ValidationEventHandler, Sub(sender As Object, e As ValidationEventArgs) errors.Add(e.Message)
-        Using reader As XmlReader = XmlReader.Create(file, settings)
-            While reader.Read()
-            End While
-        End Using
-        Return errors
+    Private Shared Function Validate(ByVal file As String) As String
+        Dim schema As String = Path.Combine(CurDir(), ConfigurationManager.AppSettings("pg_xmlschema"))
+        If Not System.IO.File.Exists(schema) Then
+            System.IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sitemap.xsd"), schema)
+        End If
+        Return New clsValidateXML().validateXML(file)
     End Function
 
     Private Shared Function Load(ByVal file As String) As XmlDocument
@@ -89,13 +84,10 @@ Public Class XmlSiteMapTests
         Next
         Assert.Equal(pages.OrderBy(Function(p) p).ToArray(), locs.OrderBy(Function(p) p).ToArray())
 
-        ' clsValidateXML reads pg_xmlschema from the working folder, where the program keeps it.
-        Dim schema As String = Path.Combine(CurDir(), ConfigurationManager.AppSettings("pg_xmlschema"))
-        If Not System.IO.File.Exists(schema) Then
-            System.IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sitemap.xsd"), schema)
-        End If
-        Assert.Equal("", New clsValidateXML().validateXML(folder & "\sitemap.xml"))
-        Assert.Empty(SchemaErrors(file))
+        Assert.Equal("", Validate(folder & "\sitemap.xml"))
+        ' A value the schema refuses is reported with its line.
+        System.IO.File.WriteAllText(file, System.IO.File.ReadAllText(file).Replace("weekly", "sometimes"))
+        Assert.Contains("LineNumber = ", Validate(folder & "\sitemap.xml"))
 
         Dim registered As DataTable = TestDb.Query("SELECT filename FROM tblfilenamesxml WHERE site_id = @p0", site)
         Assert.Equal(folder & "\sitemap.xml", registered.Rows.Cast(Of DataRow)().Single()("filename").ToString())
@@ -130,7 +122,7 @@ Public Class XmlSiteMapTests
         Dim last As XmlNodeList = Load(Path.Combine(folder, "sitemap_2.xml")).SelectNodes("/s:urlset/s:url/s:loc", Names())
         Assert.Equal("http://www.example.com/page50000.html", last.Cast(Of XmlNode)().Single().InnerText)
         For Each name As String In {"sitemap.xml", "sitemap_1.xml", "sitemap_2.xml"}
-            Assert.Empty(SchemaErrors(Path.Combine(folder, name)))
+            Assert.Equal("", Validate(folder & "\" & name))
         Next
 
         ' Each file and its compressed copy are registered for upload.

@@ -455,8 +455,9 @@ Public Class clsCrawler
                         Else
                             For Each strThisFile In m_strArrExcludeFileExt  ' make sure the thislink not in exclude file extensions, e.g. not .aspx .kml .xls
                                 ' Extensions match anywhere in the link, not only at the end, so
-                                ' ".asp" also matches ".aspx" and "/x.asp/page".
-                                If InStr(strCurrentLink, Trim(strThisFile)) > 0 Then
+                                ' ".asp" also matches ".aspx" and "/x.asp/page". An empty list leaves
+                                ' the single entry ".", which is no extension.
+                                If Trim(strThisFile) <> "." AndAlso InStr(strCurrentLink, Trim(strThisFile)) > 0 Then
                                     'If does have .asp for example, then we're not interested
                                     bolThisFolder = True
                                 End If

@@ -126,9 +126,9 @@ Public Class clsRobots
         End If
         If str <> "" Then
             robotsFound = True
-            ' Splits on line feed only; the Trim calls below remove the carriage return left by
-            ' CRLF endings.
-            lines = str.Split(ChrW(10))
+            ' getPage turns every line break into a space, so the text is cut again before each
+            ' field name.
+            lines = System.Text.RegularExpressions.Regex.Split(str, "(?=\b(?:user-agent|disallow|allow|sitemap|crawl-delay)\s*:)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             num = lines.GetUpperBound(0)
             For Each s As String In lines
 

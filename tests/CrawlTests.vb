@@ -18,11 +18,6 @@ Public Class CrawlSite
     Private ReadOnly Server As Process
 
     Public Sub New()
-        ' Under Mono the first HtmlDecode (clsGetURL) looks up the web encoder in the web
-        ' configuration, which replaces the application settings of this test domain with empty
-        ' ones (the program's own process keeps them). Naming the default encoder skips the look-up.
-        Dim encoder As Type = Type.GetType("System.Web.Util.HttpEncoder, System.Web, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")
-        encoder.GetProperty("Current").SetValue(Nothing, encoder.GetProperty("Default").GetValue(Nothing))
         Dim data As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data")
         For Each file As String In Directory.GetFiles(Path.Combine(data, "site"), "*", SearchOption.AllDirectories)
             Dim target As String = Folder & file.Substring(Path.Combine(data, "site").Length)
@@ -246,10 +241,12 @@ Public Class CrawlTests
         Dim info As New ProcessStartInfo("mono", """" & Path.Combine(Work, "valmerex.exe") & """ crawl")
         info.UseShellExecute = False
         info.WorkingDirectory = Work
+        info.RedirectStandardError = True
         info.EnvironmentVariables("MONO_PATH") = AppDomain.CurrentDomain.BaseDirectory
         Using program As Process = Process.Start(info)
+            Dim errors As String = program.StandardError.ReadToEnd()
             Assert.True(program.WaitForExit(60000))
-            Assert.Equal(0, program.ExitCode)
+            Assert.True(program.ExitCode = 0, errors)
         End Using
         Assert.Equal(7, Stored(id).Length)
         Assert.True(System.IO.File.Exists(Path.Combine(Work, "Harbour.xml")))

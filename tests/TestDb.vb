@@ -10,6 +10,11 @@ Public Module TestDb
     Private ReadOnly DataTables As String() = {"tblIndex", "tblFolderAlias", "tblLogText", "tblCheck", "tblfilenamesxml", "tblfilenameshtml", "tblDefineSite"}
 
     Public Sub Reset()
+        ' Under Mono the first HtmlDecode (clsGetURL) looks up the web encoder in the web
+        ' configuration, which replaces the application settings of this test domain with empty
+        ' ones (the program's own process keeps them). Naming the default encoder skips the look-up.
+        Dim encoder As Type = Type.GetType("System.Web.Util.HttpEncoder, System.Web, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")
+        encoder.GetProperty("Current").SetValue(Nothing, encoder.GetProperty("Default").GetValue(Nothing))
         Globals.databaseConnection = Globals.connection
         Globals.isSQLServer = True
         Globals.loggingState = "true"

@@ -134,6 +134,9 @@ Partial Public Class ctrlSiteSetUp
 
         End Get
         Set(ByVal Value As DataTable)
+            ' The table being replaced stops saving: a binding removed from a control may still
+            ' write the control's text into it, which would save (and encrypt) the value again.
+            If m_sites IsNot Nothing Then RemoveHandler m_sites.ColumnChanged, AddressOf ColumnChanged
             m_sites = Value
 
             UpdateBindings()

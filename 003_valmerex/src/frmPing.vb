@@ -96,6 +96,8 @@ Public Class frmPing
     '
     Private Sub UpdateData()
         Dim objTable As DataTable = CType(dgPing.DataSource, DataTable)
+        ' The row still being edited is committed first, so its changes count as well.
+        BindingContext(objTable).EndCurrentEdit()
         '
         ' check if any rows have changed
         ' and if so place in a list since this data type returns RowState change as well

@@ -265,7 +265,7 @@ Public Class clsXMLSiteMap
                                 Dim objDefineSite As New clsDefineSite
                                 objDefineSite.UpdateLastFTP(m_intSite_id)
                             Else
-                                RaiseEvent DisplayURL("Error - Site map upload : " & strFTPerror & " " & strCrawlToURL, True)
+                                RaiseEvent DisplayURL("Error - Site map upload : " & strFTPerror & " " & strCrawlToURL, False)
                                 If loggingState = "true" Then
                                     Dim objLogTable As New clsLogTable
                                     objLogTable.AddToTable("Error - Site map upload", strFTPerror & " " & strCrawlToURL)

@@ -14,20 +14,6 @@ Public Class FtpPingEmailTests
     Private Const SmtpPort As Integer = 2526
 
     ''' <summary>
-    ''' Mono's System.Web, on first use (HttpUtility in the crawler and the ping), puts its own
-    ''' configuration system in place, which reads the entry program's config: here the test
-    ''' runner's, not tests.dll.config. Setting System.Web up first and then giving
-    ''' ConfigurationManager back a client configuration keeps app.config in force.
-    ''' </summary>
-    Public Sub New()
-        Dim web As Type = Type.GetType("System.Web.Configuration.WebConfigurationManager, System.Web, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")
-        web.GetMethod("Init", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
-        Dim manager As Type = GetType(Configuration.ConfigurationManager)
-        Dim client As Object = Activator.CreateInstance(manager.Assembly.GetType("System.Configuration.ClientConfigurationSystem"), True)
-        manager.GetMethod("ChangeConfigurationSystem", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {client})
-    End Sub
-
-    ''' <summary>
     ''' pyftpdlib with its debug log, which names each command (PASV or PORT) it receives.
     ''' </summary>
     Private Shared Function FtpServer(ByVal folder As String, ByVal port As Integer) As Process

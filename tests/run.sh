@@ -18,7 +18,7 @@ disown
 dotnet stubs/sqlserver/bin/Debug/net10.0/sqlserver.dll $port "$work/valmerex.db" 003_valmerex/src/valmerex_schema.sql >"$work/sqlserver.log" 2>&1 &
 sql=$!
 disown
-for i in $(seq 1 50); do (echo >/dev/tcp/127.0.0.1/$port) 2>/dev/null && break; sleep 0.2; done
+for i in $(seq 1 50); do (echo >/dev/tcp/127.0.0.1/$port) 2>/dev/null && [ -e /tmp/.X11-unix/X$display ] && break; sleep 0.2; done
 
 runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net4*/ | tail -1)
 cd "$work"

@@ -432,6 +432,7 @@ Public Class FtpPingEmailTests
                              Dim failed As New clsEmail("127.0.0.1", "", "", "admin@local", "crawler@local", "valmerex", "", "", "log file", "", "", Path.Combine(work, "error.txt"))
                              Assert.NotEqual("", failed.SendEmail())
                              Assert.Equal(failed.SendEmail(), failed.GetError)
+                             Assert.Equal(2, TestDb.Query("SELECT logtype FROM tblLogText WHERE logtype LIKE 'Error sending email%'").Rows.Count)
                              SetEmail(1)
                              main.CrawlerEventHandler()
                              Assert.Single(Mails(mail))

@@ -79,6 +79,10 @@ Public Class clsEmail
         Catch ex As System.Exception
 
             m_strError = ex.Message
+            If loggingState = "true" Then
+                Dim logTable As New clsLogTable
+                logTable.AddToTable("Error sending email [clsEmail, SendEmail]", m_strSMTPServer & " " & ex.Message)
+            End If
 
         End Try
 

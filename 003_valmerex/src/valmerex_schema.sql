@@ -52,7 +52,7 @@ CREATE TABLE tblDefineSite (
     last_crawled NVARCHAR(50),
     last_ftp NVARCHAR(50),
     last_ping NVARCHAR(50),
-    title INT NOT NULL DEFAULT 0,
+    title INT NOT NULL DEFAULT 1,
     description INT NOT NULL DEFAULT 0,
     url INT NOT NULL DEFAULT 0,
     extracts INT NOT NULL DEFAULT 0,

@@ -134,8 +134,8 @@ Public Class clsOtherFormating
                 m_strGroupNameForUnnamedGroups = CStr(m_dtLocalTable.Rows(0)("groupnameforunnamedgroup"))
             End If
             m_intTableBorderWidth = CInt(m_dtLocalTable.Rows(0)("tableborderwidth"))
-            m_intTableCellPadding = CInt(m_dtLocalTable.Rows(0)("tablecellspacing"))
-            m_intTableCellSpacing = CInt(m_dtLocalTable.Rows(0)("tablecellpadding"))
+            m_intTableCellPadding = CInt(m_dtLocalTable.Rows(0)("tablecellpadding"))
+            m_intTableCellSpacing = CInt(m_dtLocalTable.Rows(0)("tablecellspacing"))
             m_bolDisplayEllipsis = CBool(m_dtLocalTable.Rows(0)("displayellipsis"))
 
         Else        ' Else some error

@@ -271,6 +271,7 @@ Partial Public Class ctrlSiteSetUp
         ' Types 1 and 2 force categories on and lock the checkbox.
         If strNewValue = Globals.formatTypeNames.strFormatType1 Then
             chkCategories.Checked = True
+            SaveChanges("categories", "System.Int32", "1")
             chkCategories.Enabled = False
             txtSortCategories.Enabled = True
             txtSortCategories.Visible = True
@@ -280,6 +281,7 @@ Partial Public Class ctrlSiteSetUp
         End If
         If strNewValue = Globals.formatTypeNames.strFormatType2 Then
             chkCategories.Checked = True
+            SaveChanges("categories", "System.Int32", "1")
             chkCategories.Enabled = False
             txtSortCategories.Enabled = True
             txtSortCategories.Visible = True

@@ -371,8 +371,8 @@ Public Class clsHTMLSiteMap
                     End If
                 End If
 
-                ' select only the rows that match the LIKE statement above
-                drFound = map.Select(strQuery)
+                ' select only the rows that match the LIKE statement above, in the map's order
+                drFound = New DataView(map, strQuery, "", DataViewRowState.CurrentRows).ToTable().Select()
 
                 ' if there are greater than 0 then display them
                 If drFound.Length > 0 Then

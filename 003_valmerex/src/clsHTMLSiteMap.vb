@@ -418,6 +418,7 @@ Public Class clsHTMLSiteMap
                     End Try
 
                     Dim strCacheFolder As String = ""
+                    firsttimethrough = True
                     Dim strPrevFoldername As String = ""
 
                     ' With a template set, no html, head or body wrapper is written. The file then
@@ -523,8 +524,8 @@ Public Class clsHTMLSiteMap
                                             strsitemap = strsitemap & "<td>&nbsp;</td>" & vbCrLf
                                             strsitemap = strsitemap & "</tr>" & vbCrLf
                                         Next
-                                        firsttimethrough = True
                                     End If
+                                    firsttimethrough = False
                                     If format.useCssCategory Then
                                         strsitemap = strsitemap & "<tr>" & vbCrLf
                                         strsitemap = strsitemap & "<td valign=" & Chr(34) & "top" & Chr(34) & " class=" & Chr(34) & format.cssCategory & Chr(34) & ">"
@@ -877,8 +878,8 @@ Public Class clsHTMLSiteMap
                     End If
                 End If
 
-                ' select only the rows that match the LIKE statement above
-                drFound = map.Select(strQuery)
+                ' select only the rows that match the LIKE statement above, in the map's order
+                drFound = New DataView(map, strQuery, "", DataViewRowState.CurrentRows).ToTable().Select()
 
                 ' if there are greater than 0 then display them
                 If drFound.Length > 0 Then
@@ -921,6 +922,7 @@ Public Class clsHTMLSiteMap
                     End Try
 
                     Dim strCacheFolder As String = ""
+                    firsttimethrough = True
 
                     If format.template = "" Then
                         strsitemap = ""
@@ -1007,8 +1009,8 @@ Public Class clsHTMLSiteMap
                                 strsitemap = strsitemap & "<td>&nbsp;</td>" & vbCrLf
                                 strsitemap = strsitemap & "</tr>" & vbCrLf
                             Next
-                            firsttimethrough = True
                         End If
+                        firsttimethrough = False
 
 
                         ' folder row
@@ -1353,8 +1355,8 @@ Public Class clsHTMLSiteMap
                         mystr = mystr & "<td>&nbsp;</td>" & vbCrLf
                         mystr = mystr & "</tr>" & vbCrLf
                     Next
-                    firsttimethrough = True
                 End If
+                firsttimethrough = False
 
                 ' folder row
                 If format.useCssCategory Then
@@ -1844,8 +1846,8 @@ Public Class clsHTMLSiteMap
                                     mystr = mystr & "<td>&nbsp;</td>" & vbCrLf
                                     mystr = mystr & "</tr>" & vbCrLf
                                 Next
-                                firsttimethrough = True
                             End If
+                            firsttimethrough = False
 
                             If format.useCssCategory Then
                                 mystr = mystr & "<tr>" & vbCrLf

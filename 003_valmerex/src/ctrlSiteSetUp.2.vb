@@ -36,6 +36,11 @@ Partial Public Class ctrlSiteSetUp
         dtTime.CustomFormat = "HH:mm"
         dtTime.ShowUpDown = True
         dtTime.AllowDrop = True
+        ' The date pickers read back the month/day/year text that ColumnChanged stores.
+        dtDate.Format = DateTimePickerFormat.Custom
+        dtDate.CustomFormat = "MM/dd/yyyy"
+        dtPicker.Format = DateTimePickerFormat.Custom
+        dtPicker.CustomFormat = "MM/dd/yyyy"
 
         Try
 
@@ -495,7 +500,7 @@ Partial Public Class ctrlSiteSetUp
 
     End Sub
 
-    Private Sub txtPriority_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtPriority_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPriority.LostFocus
 
         If Me.txtPriority.Text <> "" Then
 
@@ -593,7 +598,7 @@ Partial Public Class ctrlSiteSetUp
 
     End Sub
 
-    Private Sub txtFileLastMod_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtFileLastMod_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFileLastMod.TextChanged
         Select Case txtFileLastMod.Text
             Case "None"
 

@@ -103,6 +103,10 @@ Public Class frmMain
         Dim textFile As IO.FileInfo
         Dim objLicense As EncryptedLicense
 
+        ' Mono raises Load again when ShowInTaskbar re-creates the window (the tray's Open); the
+        ' start runs once.
+        If TrayIcon IsNot Nothing Then Exit Sub
+
         ' CurDir() is the process working directory, which can differ from the executable's
         ' folder, for example when started from a shortcut. Later logging in this form writes to
         ' the same path.

@@ -621,7 +621,7 @@ Public Class frmMain
                             End If
 
                             If boolMonthly = True Then
-                                If Now.Month = dtmDateFrom.Month And Now.Day = dtmDateFrom.Day AndAlso strTimeFrom = strCurrentTime Then
+                                If Now.Day = dtmDateFrom.Day AndAlso strTimeFrom = strCurrentTime Then
                                     'Schedule True
                                     runone(site_id)
                                 End If

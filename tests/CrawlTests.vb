@@ -113,10 +113,6 @@ Public Class CrawlTests
         Return pages.Select(Function(p) Site.Root & p).OrderBy(Function(u) u, StringComparer.Ordinal).ToArray()
     End Function
 
-    Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
-        Return CType(parent.Controls.Find(name, True)(0), T)
-    End Function
-
     Private Shared Function MenuItem(ByVal main As frmMain, ByVal name As String) As ToolStripItem
         Return CType(main.MainMenuStrip.Items("CrawlingToolStripMenuItem"), ToolStripMenuItem).DropDownItems(name)
     End Function

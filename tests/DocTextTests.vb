@@ -23,26 +23,10 @@ Public Class DocTextTests
         File.Copy(Path.Combine(Docs, "survey.doc"), Path.Combine(site, "survey.doc"))
         File.WriteAllText(Path.Combine(site, "plain.doc"), "This is plain text, not a Word document.")
 
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
-        Dim info As New ProcessStartInfo("python3", "-m http.server --bind 127.0.0.1 --directory """ & site & """ " & port)
-        info.UseShellExecute = False
-        info.RedirectStandardOutput = True
-        info.RedirectStandardError = True
-        Dim server As Process = Process.Start(info)
+        Dim port As Integer = Servers.FreePort()
+        Dim server As Process = Servers.Http(site, port)
         Dim before As String = Directory.GetCurrentDirectory()
         Try
-            For i As Integer = 1 To 50
-                Try
-                    Using client As New TcpClient("127.0.0.1", port)
-                    End Using
-                    Exit For
-                Catch ex As SocketException
-                    Threading.Thread.Sleep(100)
-                End Try
-            Next
             Directory.SetCurrentDirectory(work)
             Dim document As New clsOtherFileTypes
             document.DownloadFile("http://127.0.0.1:" & port & "/" & name, "tests", ".doc", "", "", "", False)
@@ -52,8 +36,7 @@ Public Class DocTextTests
             Return text
         Finally
             Directory.SetCurrentDirectory(before)
-            server.Kill()
-            server.WaitForExit()
+            Servers.Stop(server)
             Directory.Delete(site, True)
         End Try
     End Function

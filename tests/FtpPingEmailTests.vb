@@ -50,38 +50,6 @@ Public Class FtpPingEmailTests
     End Sub
 
     ''' <summary>
-    ''' Runs a test in a working folder of its own, as the program runs in CurDir().
-    ''' </summary>
-    Private Shared Sub InWorkFolder(ByVal test As Action(Of String))
-        Dim work As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Directory.CreateDirectory(work)
-        Dim old As String = CurDir()
-        Directory.SetCurrentDirectory(work)
-        Try
-            test(work)
-        Finally
-            Directory.SetCurrentDirectory(old)
-            Directory.Delete(work, True)
-        End Try
-    End Sub
-
-    Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
-        Return CType(parent.Controls.Find(name, True)(0), T)
-    End Function
-
-    ''' <summary>
-    ''' Opens the site's set-up panel as a double-click in the site manager does.
-    ''' </summary>
-    Private Shared Function OpenSite(ByVal main As frmMain, ByVal name As String) As Control
-        Find(Of Button)(main, "cmdSiteManager").PerformClick()
-        Dim list As ListView = Find(Of ListView)(main, "lstSites")
-        list.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = name).Selected = True
-        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {EventArgs.Empty})
-        Gui.Pump(200)
-        Return Find(Of Control)(main, "CtrlSiteSetUp")
-    End Function
-
-    ''' <summary>
     ''' Brings the tab holding the control to the front.
     ''' </summary>
     Private Shared Sub ShowTab(ByVal target As Control)
@@ -120,7 +88,7 @@ Public Class FtpPingEmailTests
 
     <Fact>
     Public Sub TestConnectionLogsInWithThePasswordTypedInThePanel()
-        InWorkFolder(Sub(work)
+        InFolder(Sub(work)
                          Dim port As Integer = Servers.FreePort()
                          Dim site As Integer = NewFtpSite(work, "http://127.0.0.1/", port)
                          TestDb.Exec("UPDATE tblDefineSite SET pw = '' WHERE recid = @p0", site)
@@ -150,7 +118,7 @@ Public Class FtpPingEmailTests
 
     <Fact>
     Public Sub FtpButtonsUploadEveryRegisteredFilePassiveOrActiveAsSet()
-        InWorkFolder(Sub(work)
+        InFolder(Sub(work)
                          Dim port As Integer = Servers.FreePort()
                          Dim site As Integer = NewFtpSite(work, "http://127.0.0.1/", port)
                          AddPages(site, "http://127.0.0.1/")
@@ -185,7 +153,7 @@ Public Class FtpPingEmailTests
 
     <Fact>
     Public Sub MakingAMapWithFtpSiteMapSetUploadsItAtOnce()
-        InWorkFolder(Sub(work)
+        InFolder(Sub(work)
                          Dim port As Integer = Servers.FreePort()
                          Dim site As Integer = NewFtpSite(work, "http://127.0.0.1/", port)
                          AddPages(site, "http://127.0.0.1/")
@@ -225,7 +193,7 @@ Public Class FtpPingEmailTests
 
     <Fact>
     Public Sub MapsPastTheSizeLimitsAreNotUploaded()
-        InWorkFolder(Sub(work)
+        InFolder(Sub(work)
                          Dim port As Integer = Servers.FreePort()
                          Dim site As Integer = NewFtpSite(work, "http://127.0.0.1/", port)
                          TestDb.Exec("UPDATE tblDefineSite SET ftpsitemap = 1 WHERE recid = @p0", site)
@@ -261,7 +229,7 @@ Public Class FtpPingEmailTests
 
     <Fact>
     Public Sub PingUrlsAreSetUpInTheGridAndRequestedWithTheSiteMapAddress()
-        InWorkFolder(Sub(work)
+        InFolder(Sub(work)
                          Dim www As String = Path.Combine(work, "www")
                          Directory.CreateDirectory(www)
                          File.WriteAllText(Path.Combine(www, "ping.html"), "<html><body>Received</body></html>")
@@ -369,7 +337,7 @@ Public Class FtpPingEmailTests
 
     <Fact>
     Public Sub ACrawlMailsItsLogsAndTheEndOfTheRunMailsErrorTxt()
-        InWorkFolder(Sub(work)
+        InFolder(Sub(work)
                          Dim www As String = Path.Combine(work, "www")
                          Directory.CreateDirectory(www)
                          File.WriteAllText(Path.Combine(www, "index.html"), "<html><head><title>Home</title></head><body>Home</body></html>")
@@ -410,7 +378,7 @@ Public Class FtpPingEmailTests
 
     <Fact>
     Public Sub NoMailWhenSendEmailIsOffAndAnUnreachableServerIsNotFatal()
-        InWorkFolder(Sub(work)
+        InFolder(Sub(work)
                          TestDb.Reset()
                          Dim mail As String = Path.Combine(work, "mail")
                          Directory.CreateDirectory(mail)

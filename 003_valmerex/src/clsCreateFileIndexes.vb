@@ -88,20 +88,14 @@ Public Class clsCreateFileIndexes
                 m_strSingle = "XML site map created : " & m_strFileName
             Else
                 ' C:\out\sitemap.xml gets the parts C:\out\sitemap_1.xml, C:\out\sitemap_2.xml, ...
+                Dim objFileName As New clsCreateFile
                 Dim intSlash As Integer = Math.Max(InStrRev(m_strFileName, "\"), InStrRev(m_strFileName, "/"))
-                Dim strName As String = Mid(m_strFileName, intSlash + 1)
-                Dim intDot As Integer = InStrRev(strName, ".")
-                If intDot = 0 Then
-                    intDot = strName.Length + 1
-                End If
                 Dim lstParts As New List(Of String)
                 Dim lstFiles As New List(Of String)
-                Dim strPartName As String
                 Dim intPart As Integer
                 For intPart = 0 To (lstURLs.Count - 1) \ MAX_URLS
-                    strPartName = Left(strName, intDot - 1) & "_" & (intPart + 1) & Mid(strName, intDot)
-                    lstFiles.Add(Left(m_strFileName, intSlash) & strPartName)
-                    lstParts.Add(strRootSite & strPartName)
+                    lstFiles.Add(objFileName.addLetterToFileName(m_strFileName, "_" & (intPart + 1)))
+                    lstParts.Add(strRootSite & Mid(lstFiles(intPart), intSlash + 1))
                     WriteXML(lstFiles(intPart), "urlset", lstURLs.GetRange(intPart * MAX_URLS, Math.Min(MAX_URLS, lstURLs.Count - intPart * MAX_URLS)))
                 Next
                 WriteXML(m_strFileName, "sitemapindex", lstParts)

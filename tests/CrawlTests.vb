@@ -240,9 +240,9 @@ Public Class CrawlTests
         info.RedirectStandardError = True
         info.EnvironmentVariables("MONO_PATH") = AppDomain.CurrentDomain.BaseDirectory
         Using program As Process = Process.Start(info)
-            Dim errors As String = program.StandardError.ReadToEnd()
+            Dim errors As Threading.Tasks.Task(Of String) = program.StandardError.ReadToEndAsync()
             Assert.True(program.WaitForExit(60000))
-            Assert.True(program.ExitCode = 0, errors)
+            Assert.True(program.ExitCode = 0, errors.Result)
         End Using
         Assert.Equal(7, Stored(id).Length)
         Assert.True(System.IO.File.Exists(Path.Combine(Work, "Harbour.xml")))

@@ -35,26 +35,26 @@ Public Module TestDb
     End Function
 
     Public Function Exec(ByVal sql As String, ParamArray values As Object()) As Integer
-        Using conn As New SqlConnection(Globals.connection), cmd As New SqlCommand(sql, conn)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
+        Using cmd As SqlCommand = NewCommand(sql, values), conn As SqlConnection = cmd.Connection
             conn.Open()
             Return cmd.ExecuteNonQuery()
         End Using
     End Function
 
     Public Function Query(ByVal sql As String, ParamArray values As Object()) As DataTable
-        Using conn As New SqlConnection(Globals.connection), cmd As New SqlCommand(sql, conn)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
+        Using cmd As SqlCommand = NewCommand(sql, values), conn As SqlConnection = cmd.Connection, adapter As New SqlDataAdapter(cmd)
             Dim table As New DataTable
-            Using adapter As New SqlDataAdapter(cmd)
-                adapter.Fill(table)
-            End Using
+            adapter.Fill(table)
             Return table
         End Using
+    End Function
+
+    Private Function NewCommand(ByVal sql As String, ByVal values As Object()) As SqlCommand
+        Dim cmd As New SqlCommand(sql, New SqlConnection(Globals.connection))
+        For i As Integer = 0 To values.Length - 1
+            cmd.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        Return cmd
     End Function
 
 End Module

@@ -337,6 +337,32 @@ Public Class HtmlSiteMapTests
         Directory.Delete(folder, True)
     End Sub
 
+    ''' <summary>
+    ''' The size dialog only warns about text that is no number; the database refuses it, as SQL
+    ''' Server refuses the conversion, and the list goes on showing the stored value.
+    ''' </summary>
+    <Fact>
+    Public Sub TextInANumberOptionIsRefusedByTheDatabase()
+        Dim folder As String = NewFolder()
+        Dim site As Integer = NewMapSite(folder)
+        Dim other As New frmOtherFormating(site)
+        other.Show()
+        Try
+            Dim list As ListView = Find(other, "lstFormat")
+            Dim before As String() = Rows(list)
+            Gui.AnswerMessageBoxes(Sub() OnDialogs(Sub() ClickRow(list, "Table border width"),
+                                                   [Step]("frmChangeSize", Sub(f)
+                                                                               Find(f, "txtSize").Text = "abc"
+                                                                               Find(f, "cmdChange").PerformClick()
+                                                                           End Sub)))
+            Assert.Contains(Gui.Messages, Function(m) m.StartsWith("Error in update: ") AndAlso m.Contains("Conversion failed when converting the nvarchar value 'abc' to data type int."))
+            Assert.Equal(before, Rows(list))
+        Finally
+            other.Close()
+        End Try
+        Directory.Delete(folder, True)
+    End Sub
+
     <Fact>
     Public Sub FolderAliasGivenInItsDialogHeadsTheNextMap()
         Dim folder As String = NewFolder()

@@ -360,6 +360,16 @@ Public Class TdsSession
                                                   Return String.CompareOrdinal(a, b)
                                               End Try
                                           End Function)
+        ' The CHECK of number, bit and date columns: a value their type can't read is refused with
+        ' SQL Server's conversion error.
+        db.CreateFunction(Of Object, String, Boolean)("converts", Function(value As Object, declared As String)
+                                                                     Try
+                                                                         ToType(value, DeclaredTypes(declared))
+                                                                         Return True
+                                                                     Catch ex As Exception
+                                                                         Throw New InvalidCastException("Conversion failed when converting the nvarchar value '" & Convert.ToString(value, Invariant) & "' to data type " & declared.ToLower() & ".")
+                                                                     End Try
+                                                                 End Function, True)
         Return db
     End Function
 

@@ -23,6 +23,9 @@ Public Module Translator
     ' In CREATE TABLE only: text columns compare as SQL Server's default collation does, and
     ' DATETIME columns as datetimes.
     Private ReadOnly TypedColumn As New Regex("(?:^|[(,])\s*""?\w+""?\s+(N?(?:VAR)?CHAR|N?TEXT|(?:SMALL)?DATETIME)\b(\s*\(\s*\d+\s*\))?", RegexOptions.IgnoreCase)
+    ' In CREATE TABLE only: number, bit and date columns refuse a value that SQL Server could not
+    ' convert to their type (TdsSession's converts function).
+    Private ReadOnly CheckedColumn As New Regex("(?:^|[(,])\s*""?(\w+)""?\s+((?:SMALL|TINY|BIG)?INT|INTEGER|REAL|FLOAT|BIT|(?:SMALL)?DATETIME)\b(?!\s+PRIMARY\b)", RegexOptions.IgnoreCase)
 
     ' A SET option statement: group 1 the option, group 2 the rest (ON, OFF, ...).
     Public ReadOnly SetOption As New Regex("^SET\s+(\w+)\s*(.*)$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
@@ -47,7 +50,10 @@ Public Module Translator
             For i As Integer = 0 To Rules.GetLength(0) - 1
                 part = Regex.Replace(part, Rules(i, 0), Rules(i, 1), RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             Next
-            If Regex.IsMatch(part, "^\s*CREATE\s+TABLE\b", RegexOptions.IgnoreCase) Then part = TypedColumn.Replace(part, Function(m) m.Value & If(m.Groups(1).Value.ToUpper().EndsWith("DATETIME"), " COLLATE SQLDATETIME", " COLLATE NOCASE"))
+            If Regex.IsMatch(part, "^\s*CREATE\s+TABLE\b", RegexOptions.IgnoreCase) Then
+                part = TypedColumn.Replace(part, Function(m) m.Value & If(m.Groups(1).Value.ToUpper().EndsWith("DATETIME"), " COLLATE SQLDATETIME", " COLLATE NOCASE"))
+                part = CheckedColumn.Replace(part, Function(m) m.Value & " CHECK (converts(""" & m.Groups(1).Value & """, '" & m.Groups(2).Value.ToUpper() & "'))")
+            End If
             result.Add(Regex.Replace(part, "\x01(\d+)\x01", Function(m) literals(CInt(m.Groups(1).Value))).Trim())
         Next
         Return result

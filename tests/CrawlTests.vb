@@ -192,6 +192,13 @@ Public Class CrawlTests
             Find(Of Button)(main, "cmdStart").PerformClick()
             WaitFor(main, "OK Crawling Finished")
             Assert.Contains("OK XML site map created : " & Work & "\Quay.xml", Lines(main))
+
+            ' The site opened again: "Display XML Site Map" shows the map's lines.
+            Dim display As Button = Find(Of Button)(OpenSite(main, "Quay"), "cmdDisplaySiteMap")
+            ShowTab(display)
+            display.PerformClick()
+            Dim map As String() = System.IO.File.ReadAllLines(Path.Combine(Work, "Quay.xml"))
+            Assert.Equal(map, Find(Of TextBox)(main, "txtResults").Lines.Take(map.Length).ToArray())
         Finally
             Gui.Close(main)
         End Try
@@ -281,11 +288,13 @@ Public Class CrawlTests
     ''' <summary>
     ''' robots.txt disallows /private/; the index also links to ABOUT.html (a second spelling of
     ''' about.html), skip.html, news/, map.zip, report.pdf, missing.html and a page on another host.
+    ''' Each exclusion box holds two lines, as Mono's text box (LF) or Windows' (CRLF) gives them.
     ''' </summary>
     <Fact>
     Public Sub RobotsExclusionsAndOutsideLinksAreNotFollowedAndA404IsReported()
         Dim id As Integer = NewCrawlSite("Harbour")
-        TestDb.Exec("UPDATE tblDefineSite SET userobots = 1, excludedirectories = @p1, excludedfiles = 'skip.html', excludefileextensions = 'zip  pdf' WHERE recid = @p0", id, "/news/" & vbCrLf & "/other/")
+        TestDb.Exec("UPDATE tblDefineSite SET userobots = 1, excludedirectories = @p1, excludedfiles = @p2, excludefileextensions = @p3 WHERE recid = @p0", _
+                    id, "/other/" & vbLf & "/news/", "other.html" & vbLf & "skip.html", "zip" & vbCrLf & "pdf")
 
         Dim shown As List(Of String) = Crawl(id)
 
@@ -293,6 +302,17 @@ Public Class CrawlTests
         Assert.Equal(Urls("index.html", "about.html", "survey.doc"), Stored(id))
         Assert.Contains("False Error : " & Site.Root & "missing.html Page not found", shown)
         Assert.Contains("True Crawling Finished for " & Site.Root & "index.html - please wait while files are created and saved", shown)
+    End Sub
+
+    <Fact>
+    Public Sub ARobotsFileThatCanNotBeFetchedIsReported()
+        Dim id As Integer = NewCrawlSite("Harbour")
+        Dim nowhere As String = "http://127.0.0.1:" & Servers.FreePort() & "/"
+        TestDb.Exec("UPDATE tblDefineSite SET userobots = 1, rootsite = @p1, rootpage = @p2 WHERE recid = @p0", id, nowhere, nowhere & "index.html")
+
+        Dim shown As List(Of String) = Crawl(id)
+
+        Assert.Contains(shown, Function(s) s.StartsWith("False Error : " & nowhere & "robots.txt "))
     End Sub
 
     <Fact>

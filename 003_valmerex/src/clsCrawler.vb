@@ -96,7 +96,7 @@ Public Class clsCrawler
         m_strConnect = globals.databaseConnection
         m_strRobotsDisallow = in_strRobotsDisallow
         'exclude directories
-        m_strDirExclude = Replace(m_strDirExclude, vbCrLf, ",")
+        m_strDirExclude = Regex.Replace(m_strDirExclude, "\r?\n", ",")
         ' Robots disallow entries are appended to the excluded directories and matched the same
         ' way in getLinks.
         If m_strRobotsDisallow <> "" Then
@@ -108,10 +108,10 @@ Public Class clsCrawler
         End If
         m_strArrDirExclude = Split(m_strDirExclude, ",")
         'exclude individual file
-        m_strFileExclude = Replace(m_strFileExclude, vbCrLf, ",")
+        m_strFileExclude = Regex.Replace(m_strFileExclude, "\r?\n", ",")
         m_strArrFileExclude = Split(m_strFileExclude, ",")
         'exclude file extensions
-        m_strExcludeFileExt = Replace(m_strExcludeFileExt, vbCrLf, "") ' seperate the text boxes return to just 32
+        m_strExcludeFileExt = Regex.Replace(m_strExcludeFileExt, "\r?\n", " ") ' seperate the text boxes return to just 32
         m_strExcludeFileExt = Trim(m_strExcludeFileExt) ' get rid of extra spaces at beg and end
         ' Example: " pdf   doc xls " becomes ".pdf .doc .xls" and splits into three entries.
         m_strExcludeFileExt = Regex.Replace(m_strExcludeFileExt, "\s{1,}", " ") ' turn any group of spaces to a single space

@@ -280,6 +280,7 @@ Public Class clsWorkerCrawler : Inherits clsCrawlerWrapperBase
 
                 ' Check if user wants to use a robot.txt
                 Dim o_robots As New clsRobots(non_strRootSite, "robots.txt", intUniqueID, non_strWindowsUsername, non_strWindowsPassword, non_strWindows_Domain, non_bolWindowsAuth)
+                AddHandler o_robots.DisplayURL, AddressOf OnDisplay
 
                 ' Empty when robots handling is off or the robots file gives no wildcard
                 ' disallows.

@@ -441,7 +441,7 @@ Partial Public Class ctrlSiteSetUp
         fileSize = theFile.GetUpperBound(0)
 
         If fileSize > 0 Then
-            txtResults.Lines = SiteMapFileName.getFile()
+            txtResults.Text = String.Join(vbCrLf, theFile)
         Else
             txtResults.Text = "File is empty"
         End If

@@ -109,6 +109,19 @@ Public Class FtpPingEmailTests
                              Assert.NotEqual("secret", SiteValue(site, "pw").ToString())
                              Assert.Equal("secret", New clsCrypt(SiteValue(site, "pw").ToString()).Decrypt())
                              Assert.Equal({"FTP Message: Connection OK"}, Click(panel, "cmdTestFTP"))
+
+                             ' Entering and leaving either password box without typing keeps what
+                             ' is stored, and the panel opened again still logs in.
+                             Dim windows As Control = Find(Of Control)(panel, "txtWindows_Password")
+                             Dim domain As Control = Find(Of Control)(panel, "txtWindows_Domain")
+                             TypeInto(windows, "domain secret", domain)
+                             Dim stored As Object() = {SiteValue(site, "pw"), SiteValue(site, "windows_password")}
+                             TypeInto(password, password.Text, host)
+                             TypeInto(windows, windows.Text, domain)
+                             Assert.Equal(stored, {SiteValue(site, "pw"), SiteValue(site, "windows_password")})
+                             Assert.Equal("domain secret", New clsCrypt(stored(1).ToString()).Decrypt())
+                             Gui.AnswerMessageBoxes(Sub() Find(Of Button)(panel, "cmdClose").PerformClick())
+                             Assert.Equal({"FTP Message: Connection OK"}, Click(OpenSite(main, "Test Site"), "cmdTestFTP"))
                          Finally
                              Gui.Close(main)
                              Servers.Stop(ftp)

@@ -92,7 +92,7 @@ Public Class DatabaseTests
             Assert.Equal(2, after.Rows.Count)
             Assert.Equal("Added", after.Rows(0)("name"))
             Assert.Equal(before.Rows(0)("recid"), after.Rows(1)("recid"))
-            Assert.Equal(1, CInt(after.Rows(1)("ping")))
+            Assert.True(CBool(after.Rows(1)("ping")))
             Assert.Equal("http://127.0.0.1/ping?sitemap=", after.Rows(1)("url"))
         Finally
             ' The seed rows go back as they were.

@@ -251,33 +251,44 @@ Public Class FtpPingEmailTests
                          Dim site As Integer = NewFtpSite(work, root, Servers.FreePort())
                          AddPages(site, root)
                          TestDb.Exec("UPDATE tblping SET ping = 0")
-                         TestDb.Exec("INSERT INTO tblping (ping, name, url) VALUES (0, 'Local ping', 'http://127.0.0.1/')")
+                         TestDb.Exec("INSERT INTO tblping (ping, name, url) VALUES (0, 'Local ping', 'http://127.0.0.1/'), (0, 'Local ping 2', @p0)", root & "ping.html?second=")
                          Dim http As Process = Servers.Http(www, port)
                          Dim main As frmMain = Nothing
                          Dim log As String
                          Dim shown As New List(Of String)
                          Try
-                             ' Ping is ticked and the address typed in one row, and Close is
-                             ' clicked while that row is still being edited.
+                             ' Ping is ticked in two rows, then the address typed in the first,
+                             ' and Close is clicked while that row is still being edited.
                              Dim setUp As New frmPing
                              setUp.Show()
                              Gui.Pump(200)
                              Dim grid As DataGridView = Find(Of DataGridView)(setUp, "dgPing")
-                             Dim row As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) "Local ping".Equals(r.Cells(2).Value))
+                             Dim rowNamed = Function(name As String) grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) name.Equals(r.Cells(2).Value))
+                             Dim row As DataGridViewRow = rowNamed("Local ping")
                              grid.Focus()
-                             grid.CurrentCell = row.Cells(1)
-                             grid.BeginEdit(True)
-                             CType(grid.CurrentCell, DataGridViewCheckBoxCell).EditingCellFormattedValue = True
-                             grid.NotifyCurrentCellDirty(True)
+                             For Each ticked As DataGridViewRow In {row, rowNamed("Local ping 2")}
+                                 grid.CurrentCell = ticked.Cells(1)
+                                 grid.BeginEdit(True)
+                                 CType(grid.CurrentCell, DataGridViewCheckBoxCell).EditingCellFormattedValue = True
+                                 grid.NotifyCurrentCellDirty(True)
+                             Next
                              grid.CurrentCell = row.Cells(3)
                              grid.BeginEdit(True)
                              grid.EditingControl.Text = root & "ping.html?sitemap="
                              Find(Of Button)(setUp, "cmdClose").Focus()
                              Gui.Pump(100)
                              Click(setUp, "cmdClose")
-                             Dim saved As DataTable = TestDb.Query("SELECT ping, url FROM tblping WHERE name = 'Local ping'")
-                             Assert.Equal(1, CInt(saved.Rows(0)("ping")))
+                             Dim saved As DataTable = TestDb.Query("SELECT name, url FROM tblping WHERE ping = 1 ORDER BY name")
+                             Assert.Equal({"Local ping", "Local ping 2"}, saved.Rows.Cast(Of DataRow)().Select(Function(r) r("name").ToString()).ToArray())
                              Assert.Equal(root & "ping.html?sitemap=", saved.Rows(0)("url").ToString())
+
+                             ' Opened again, the grid shows the two ticks.
+                             setUp = New frmPing
+                             setUp.Show()
+                             Gui.Pump(200)
+                             grid = Find(Of DataGridView)(setUp, "dgPing")
+                             Assert.Equal({"Local ping", "Local ping 2"}, grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) True.Equals(r.Cells(1).FormattedValue)).Select(Function(r) r.Cells(2).Value.ToString()).ToArray())
+                             Click(setUp, "cmdClose")
 
                              main = Gui.OpenMain()
                              Dim panel As Control = OpenSite(main, "Test Site")
@@ -293,10 +304,11 @@ Public Class FtpPingEmailTests
                          Finally
                              If main IsNot Nothing Then Gui.Close(main)
                              log = StopAndLog(http)
-                             TestDb.Exec("DELETE FROM tblping WHERE name = 'Local ping'")
+                             TestDb.Exec("DELETE FROM tblping WHERE name LIKE 'Local ping%'")
                          End Try
                          Dim request As String = "GET /ping.html?sitemap=http%3a%2f%2f127.0.0.1%3a" & port & "%2fsitemap.xml "
                          Assert.Equal(2, log.Split({vbLf}, StringSplitOptions.None).Count(Function(l) l.Contains(request)))
+                         Assert.Equal(2, log.Split({vbLf}, StringSplitOptions.None).Count(Function(l) l.Contains("GET /ping.html?second=http%3a%2f%2f127.0.0.1%3a")))
                          Assert.Contains("Ping result for 'Local ping' : Received", shown)
                          Assert.Contains("Search engines notified", shown)
                      End Sub)

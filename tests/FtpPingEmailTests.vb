@@ -368,7 +368,7 @@ Public Class FtpPingEmailTests
                          File.WriteAllText(Path.Combine(www, "index.html"), "<html><head><title>Home</title></head><body>Home</body></html>")
                          Dim port As Integer = Servers.FreePort()
                          Dim site As Integer = NewFtpSite(work, "http://127.0.0.1:" & port & "/", Servers.FreePort())
-                         TestDb.Exec("UPDATE tblDefineSite SET active = 1, crawlinterval = 0 WHERE recid = @p0", site)
+                         TestDb.Exec("UPDATE tblDefineSite SET active = 1, activehtmlsitemap = 1, crawlinterval = 0 WHERE recid = @p0", site)
                          SetEmail(1)
                          Dim mail As String = Path.Combine(work, "mail")
                          Directory.CreateDirectory(mail)
@@ -396,8 +396,12 @@ Public Class FtpPingEmailTests
                              Assert.Contains("Subject: valmerex", sent(n))
                              Assert.Contains("filename=" & attached(n), sent(n))
                          Next
-                         Assert.Equal(File.ReadAllText(Path.Combine(work, attached(0))), Attachment(sent(0)))
+                         ' The log goes on after the notices: the HTML map is made once they are sent.
+                         Dim logged As String = File.ReadAllText(Path.Combine(work, attached(0)))
+                         Assert.StartsWith(Attachment(sent(0)), logged)
+                         Assert.Contains("HTML site map created", logged.Substring(Attachment(sent(0)).Length))
                          Assert.Contains("***** Begin crawling site: http://127.0.0.1:" & port, Attachment(sent(0)))
+                         Assert.Equal(0, TestDb.Query("SELECT recid FROM tblLogText WHERE logtext LIKE '%Sharing violation%'").Rows.Count)
                      End Sub)
     End Sub
 
@@ -418,17 +422,23 @@ Public Class FtpPingEmailTests
                              Dim notice As New clsEmail("127.0.0.1", "", "", "admin@local", "crawler@local", "valmerex", "", "", "log file", "", "", Path.Combine(work, "none.txt"))
                              Assert.Equal("", notice.SendEmail())
                              Assert.DoesNotContain("filename=", Mails(mail).Single())
+                             ' An attached file is released once the notice is sent, and also
+                             ' when sending fails.
+                             File.WriteAllText(Path.Combine(work, "error.txt"), "Error")
+                             Dim attachedNotice As New clsEmail("127.0.0.1", "", "", "admin@local", "crawler@local", "valmerex", "", "", "log file", "", "", Path.Combine(work, "error.txt"))
+                             Assert.Equal("", attachedNotice.SendEmail())
+                             File.AppendAllText(Path.Combine(work, "error.txt"), " and more")
 
                              ' With no server listening the send fails with its reason, and the
                              ' crawl-finished handler carries on.
                              Servers.Stop(smtp)
-                             Dim failed As New clsEmail("127.0.0.1", "", "", "admin@local", "crawler@local", "valmerex", "", "", "log file", "", "", Path.Combine(work, "error.txt"))
-                             Assert.NotEqual("", failed.SendEmail())
-                             Assert.Equal(failed.SendEmail(), failed.GetError)
+                             Assert.NotEqual("", attachedNotice.SendEmail())
+                             File.AppendAllText(Path.Combine(work, "error.txt"), " and more")
+                             Assert.Equal(attachedNotice.SendEmail(), attachedNotice.GetError)
                              Assert.Equal(2, TestDb.Query("SELECT logtype FROM tblLogText WHERE logtype LIKE 'Error sending email%'").Rows.Count)
                              SetEmail(1)
                              main.CrawlerEventHandler()
-                             Assert.Single(Mails(mail))
+                             Assert.Equal(2, Mails(mail).Length)
                          Finally
                              Servers.Stop(smtp)
                              SetEmail(0)

@@ -48,7 +48,9 @@ Public Class clsEmail
 
         Try
 
-            Dim oMsg As New MailMessage
+            ' Disposing the message and its attachments (Mono's message leaves them open) releases
+            ' the attached file, also when sending fails.
+            Using oMsg As New MailMessage, oAttachments As AttachmentCollection = oMsg.Attachments
 
             oMsg.From = New MailAddress(m_strFrom)
             oMsg.To.Add(New MailAddress(m_strTo))
@@ -75,6 +77,7 @@ Public Class clsEmail
             End If
 
             oSmptClient.Send(oMsg)
+            End Using
 
         Catch ex As System.Exception
 

@@ -320,7 +320,8 @@ Partial Public Class ctrlSiteSetUp
     End Sub
 
     Protected Sub ColumnChanged(ByVal sender As Object, ByVal e As System.Data.DataColumnChangeEventArgs)
-        ' A bound box that hands back the stored text unchanged saves nothing: a password would be encrypted again.
+        ' A bound box that hands back the stored value unchanged saves nothing (Mono's binding writes
+        ' back on every validation): a password would be encrypted again.
         If e.Row.HasVersion(DataRowVersion.Original) AndAlso Object.Equals(e.Row(e.Column, DataRowVersion.Original), e.ProposedValue) Then Exit Sub
         e.Row.AcceptChanges()
 

@@ -306,9 +306,12 @@ Public Class FtpPingEmailTests
                              log = StopAndLog(http)
                              TestDb.Exec("DELETE FROM tblping WHERE name LIKE 'Local ping%'")
                          End Try
-                         Dim request As String = "GET /ping.html?sitemap=http%3a%2f%2f127.0.0.1%3a" & port & "%2fsitemap.xml "
-                         Assert.Equal(2, log.Split({vbLf}, StringSplitOptions.None).Count(Function(l) l.Contains(request)))
-                         Assert.Equal(2, log.Split({vbLf}, StringSplitOptions.None).Count(Function(l) l.Contains("GET /ping.html?second=http%3a%2f%2f127.0.0.1%3a")))
+                         ' Each ticked row is requested twice, with the site map's address.
+                         Dim requests As String() = log.Split({vbLf}, StringSplitOptions.None)
+                         For Each query As String In {"sitemap", "second"}
+                             Dim request As String = "GET /ping.html?" & query & "=http%3a%2f%2f127.0.0.1%3a" & port & "%2fsitemap.xml "
+                             Assert.Equal(2, requests.Count(Function(l) l.Contains(request)))
+                         Next
                          Assert.Contains("Ping result for 'Local ping' : Received", shown)
                          Assert.Contains("Search engines notified", shown)
                      End Sub)

@@ -339,27 +339,37 @@ Public Class HtmlSiteMapTests
 
     ''' <summary>
     ''' The size dialog only warns about text that is no number; the database refuses it, as SQL
-    ''' Server refuses the conversion, and the list goes on showing the stored value.
+    ''' Server refuses the conversion, and the list goes on showing the stored value. An emptied
+    ''' box is 0, as SQL Server converts empty text, and the map is made with it.
     ''' </summary>
     <Fact>
     Public Sub TextInANumberOptionIsRefusedByTheDatabase()
         Dim folder As String = NewFolder()
         Dim site As Integer = NewMapSite(folder)
+        TestDb.Exec("UPDATE tblDefineSite SET tableborderwidth = 2 WHERE recid = @p0", site)
         Dim other As New frmOtherFormating(site)
         other.Show()
         Try
             Dim list As ListView = Find(other, "lstFormat")
             Dim before As String() = Rows(list)
-            Gui.AnswerMessageBoxes(Sub() OnDialogs(Sub() ClickRow(list, "Table border width"),
-                                                   [Step]("frmChangeSize", Sub(f)
-                                                                               Find(f, "txtSize").Text = "abc"
-                                                                               Find(f, "cmdChange").PerformClick()
-                                                                           End Sub)))
+            Assert.Contains("Table border width=2", before)
+            Dim change As Action(Of String) = Sub(value) Gui.AnswerMessageBoxes(Sub() OnDialogs(Sub() ClickRow(list, "Table border width"),
+                                                                                               [Step]("frmChangeSize", Sub(f)
+                                                                                                                           Find(f, "txtSize").Text = value
+                                                                                                                           Find(f, "cmdChange").PerformClick()
+                                                                                                                       End Sub)))
+            change("abc")
             Assert.Contains(Gui.Messages, Function(m) m.StartsWith("Error in update: ") AndAlso m.Contains("Conversion failed when converting the nvarchar value 'abc' to data type int."))
             Assert.Equal(before, Rows(list))
+            change("")
+            Assert.DoesNotContain(Gui.Messages, Function(m) m.StartsWith("Error in update: "))
+            Assert.Equal(before.Select(Function(r) If(r = "Table border width=2", "Table border width=0", r)), Rows(list))
         Finally
             other.Close()
         End Try
+        Assert.Equal(0, TestDb.Query("SELECT tableborderwidth FROM tblDefineSite WHERE recid = @p0", site).Rows(0)(0))
+        CreateMap(site)
+        Assert.Contains("<table border=""0"" ", File.ReadAllText(Path.Combine(folder, "map.html")))
         Directory.Delete(folder, True)
     End Sub
 

@@ -1,5 +1,5 @@
 -- Database schema for 003: the tables, their seed rows and the six sort views read by clsSorter.
--- Flags are INT 0/1. Dates written from Now or from the pickers are kept as text.
+-- Flags are INT 0/1, but tblping.ping is BIT. Dates written from Now or from the pickers are kept as text.
 CREATE TABLE tblDefineSite (
     recid INT IDENTITY(1,1) PRIMARY KEY,
     sitename NVARCHAR(255) NOT NULL DEFAULT '',

@@ -326,8 +326,10 @@ Public Class TdsSession
     End Function
 
     ' A stored value as the column's type, converting as SQL Server would; throws when it can't.
+    ' Empty text is 0 in a number or bit column.
     Private Shared Function ToType(ByVal value As Object, ByVal type As Type) As Object
         If value Is DBNull.Value Then Return value
+        If TypeOf value Is String AndAlso CStr(value).Trim() = "" AndAlso type IsNot GetType(String) AndAlso type IsNot GetType(DateTime) Then value = 0
         Select Case type
             Case GetType(DateTime)
                 Return ParseDate(Convert.ToString(value, Invariant))

@@ -80,8 +80,8 @@ Public Class CrawlTests
     End Function
 
     ''' <summary>
-    ''' Runs one site's crawl as runone does and returns the lines it shows, "True text" or
-    ''' "False text".
+    ''' Runs one site's crawl as runone does (all active sites as runall does for 0) and returns
+    ''' the lines it shows, "True text" or "False text".
     ''' </summary>
     Private Shared Function Crawl(ByVal id As Integer) As List(Of String)
         Dim shown As New List(Of String)
@@ -261,12 +261,65 @@ Public Class CrawlTests
     Public Sub SiteWithoutRootPageIsReportedAndNothingStored()
         Dim id As Integer = NewCrawlSite("Harbour")
         TestDb.Exec("UPDATE tblDefineSite SET rootpage = '' WHERE recid = @p0", id)
+        ' A site after it in a run of all sites is still crawled.
+        Dim news As Integer = NewCrawlSite("News")
+        TestDb.Exec("UPDATE tblDefineSite SET rootpage = @p1 WHERE recid = @p0", news, Site.Root & "news/tide.html")
 
-        Dim shown As List(Of String) = Crawl(id)
+        Dim shown As List(Of String) = Crawl(0)
 
         Assert.Equal("False Site is not set up correctly - no root site or root page", shown(0))
-        Assert.Empty(Fetched(shown))
+        Assert.Equal(Urls("news/tide.html"), Fetched(shown))
         Assert.Empty(Stored(id))
+        Assert.Equal(Urls("news/tide.html"), Stored(news))
+    End Sub
+
+    ''' <summary>
+    ''' news/latest.html links tide.html, then its own folder, whose address begins tide.html's,
+    ''' then tide.html with a session id after its first parameter; its description has an
+    ''' apostrophe. The excluded folders end in a line break.
+    ''' </summary>
+    <Fact>
+    Public Sub FolderLinksSessionIdsAndApostrophesAreCrawledAsWritten()
+        Dim id As Integer = NewCrawlSite("News")
+        TestDb.Exec("UPDATE tblDefineSite SET rootpage = @p1, excludedirectories = @p2 WHERE recid = @p0", id, Site.Root & "news/latest.html", "/private/" & vbLf)
+
+        Crawl(id)
+
+        Assert.Equal(Urls("news/", "news/latest.html", "news/tide.html", "news/tide.html?page=2"), Stored(id))
+        Assert.Equal("The harbour's latest news", Row(id, Site.Root & "news/latest.html").Split("|"c)(1))
+    End Sub
+
+    <Fact>
+    Public Sub AFailedPageAfterAGoodOneIsNotTakenForOk()
+        Dim fetch As New clsGetURL("", "", "", False)
+        Assert.NotEqual("", fetch.getPage(Site.Root & "index.html", "", "site map crawler", 0))
+        Assert.Equal(Net.HttpStatusCode.OK, fetch.StatusCode)
+        fetch.getPage(Site.Root & "missing.html", "", "site map crawler", 0)
+        Assert.NotEqual(Net.HttpStatusCode.OK, fetch.StatusCode)
+    End Sub
+
+    <Fact>
+    Public Sub ALongTitleIsCutBeforeItsQuotesAreDoubled()
+        Dim id As Integer = NewCrawlSite("Harbour")
+        ' Doubled, the quote would stand at characters 254 and 255 of the title.
+        Call New clsLinksSiteMap().SaveLinks(Site.Root & "long.html", 100, id, New String("t"c, 253) & "'s tide tables", "", "", "")
+
+        Assert.Equal(New String("t"c, 253) & "'", Row(id, Site.Root & "long.html").Split("|"c)(0))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindowStopsARunningCrawl()
+        Dim id As Integer = NewCrawlSite("Harbour")
+        TestDb.Exec("UPDATE tblDefineSite SET crawlinterval = 1000 WHERE recid = @p0", id)
+        Dim main As frmMain = Gui.OpenMain()
+        MenuItem(main, "StartCrawlToolStripMenuItem").PerformClick()
+        WaitFor(main, "OK URL: " & Site.Root & "index.html", False)
+        Dim worker As clsWorkerCrawler = CType(GetType(frmMain).GetField("_Worker", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), clsWorkerCrawler)
+
+        Gui.AnswerMessageBoxes(Sub() Find(Of Button)(main, "cmdExit").PerformClick())
+
+        Assert.True(worker.IsCompleted)
+        Assert.True(Stored(id).Length < 3)
     End Sub
 
     <Fact>

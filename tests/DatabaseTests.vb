@@ -104,6 +104,25 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub PingGridThatCouldNotBeReadStillClosesAndEverySaveGivesItsConnectionBack()
+        TestDb.Reset()
+        TestDb.Exec("ALTER TABLE tblping RENAME TO tblping_away")
+        Try
+            Dim ping As New frmPing
+            Gui.AnswerMessageBoxes(Sub() ping.Show())
+            Assert.Contains(Gui.Messages, Function(m) m.StartsWith("Error: Error in displaying ping data"))
+            Gui.Close(ping)
+            Assert.True(ping.IsDisposed)
+        Finally
+            TestDb.Exec("ALTER TABLE tblping_away RENAME TO tblping")
+        End Try
+        ' More saves than the connection pool holds (100).
+        For i As Integer = 1 To 101
+            dbHelper.Builder(" SELECT recid, ping, name, url FROM tblping ORDER BY name ", New ArrayList())
+        Next
+    End Sub
+
+    <Fact>
     Public Sub RefusedStatementComesBackAsErrorMessageAndTheNextStillWorks()
         TestDb.Reset()
         TestDb.NewSite()

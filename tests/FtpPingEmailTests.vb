@@ -121,7 +121,12 @@ Public Class FtpPingEmailTests
                              Assert.Equal(stored, {SiteValue(site, "pw"), SiteValue(site, "windows_password")})
                              Assert.Equal("domain secret", New clsCrypt(stored(1).ToString()).Decrypt())
                              Gui.AnswerMessageBoxes(Sub() Find(Of Button)(panel, "cmdClose").PerformClick())
-                             Assert.Equal({"FTP Message: Connection OK"}, Click(OpenSite(main, "Test Site"), "cmdTestFTP"))
+                             panel = OpenSite(main, "Test Site")
+                             Assert.Equal({"FTP Message: Connection OK"}, Click(panel, "cmdTestFTP"))
+
+                             ' With no host the test says it can not log in.
+                             TypeInto(Find(Of Control)(panel, "txtHost"), "", Find(Of Control)(panel, "txtPassword"))
+                             Assert.Equal({"FTP Message: Unable to log in Connection failed"}, Click(panel, "cmdTestFTP"))
                          Finally
                              Gui.Close(main)
                              Servers.Stop(ftp)
@@ -331,6 +336,8 @@ Public Class FtpPingEmailTests
 
             Find(Of Control)(dialog, "txtSMTPServername").Text = "127.0.0.1"
             Find(Of Control)(dialog, "txtFromAddress").Text = "o'neil@local"
+            ' 49 letters and a quote fill the 50 characters; what follows is cut.
+            Find(Of Control)(dialog, "txtSMTPUsername").Text = New String("u"c, 49) & "'s"
             Find(Of CheckBox)(dialog, "chkSendEmails").Checked = True
             Assert.Equal({"Updated: Details updated"}, Click(dialog, "cmdUpdate"))
         Finally
@@ -338,8 +345,8 @@ Public Class FtpPingEmailTests
         End Try
         Dim row As DataRow = TestDb.Query("SELECT * FROM tblEmail WHERE recid = 1").Rows(0)
         SetEmail(0)
-        Assert.Equal({"127.0.0.1", "o'neil@local", "b@local", "valmerex", "log file", "1"}, _
-                     {row("smtpservername"), row("fromaddress"), row("toaddress"), row("emailsubject"), row("body"), row("sendemail")}.Select(Function(v) v.ToString()).ToArray())
+        Assert.Equal({"127.0.0.1", New String("u"c, 49) & "'", "o'neil@local", "b@local", "valmerex", "log file", "1"}, _
+                     {row("smtpservername"), row("smtpusername"), row("fromaddress"), row("toaddress"), row("emailsubject"), row("body"), row("sendemail")}.Select(Function(v) v.ToString()).ToArray())
     End Sub
 
     ''' <summary>
@@ -425,6 +432,9 @@ Public Class FtpPingEmailTests
                              Dim notice As New clsEmail("127.0.0.1", "", "", "admin@local", "crawler@local", "valmerex", "", "", "log file", "", "", Path.Combine(work, "none.txt"))
                              Assert.Equal("", notice.SendEmail())
                              Assert.DoesNotContain("filename=", Mails(mail).Single())
+                             ' So is a notice that names no attachment.
+                             Assert.Equal("", New clsEmail("127.0.0.1", "", "", "admin@local", "crawler@local", "valmerex", "", "", "log file", "", "", "").SendEmail())
+                             Assert.Equal(2, Mails(mail).Length)
                              ' An attached file is released once the notice is sent, and also
                              ' when sending fails.
                              File.WriteAllText(Path.Combine(work, "error.txt"), "Error")
@@ -441,7 +451,7 @@ Public Class FtpPingEmailTests
                              Assert.Equal(2, TestDb.Query("SELECT logtype FROM tblLogText WHERE logtype LIKE 'Error sending email%'").Rows.Count)
                              SetEmail(1)
                              main.CrawlerEventHandler()
-                             Assert.Equal(2, Mails(mail).Length)
+                             Assert.Equal(3, Mails(mail).Length)
                          Finally
                              Servers.Stop(smtp)
                              SetEmail(0)

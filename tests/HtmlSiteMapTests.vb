@@ -210,6 +210,29 @@ Public Class HtmlSiteMapTests
         Assert.False(Directory.Exists(folder))
         Assert.Empty(Registered(site))
         Assert.NotEmpty(TestDb.Query("SELECT recid FROM tblLogText WHERE logtype = 'Error in saving text to sitemap [clsSiteMap, AddText]'").Rows)
+
+        ' A site with no row keeps the default formats.
+        Assert.Null(New clsFormat(site + 1).formatType)
+        Assert.Equal(0, New clsOtherFormating(site + 1).TableCellPadding)
+    End Sub
+
+    ''' <summary>
+    ''' An address shown unlinked in its CSS class stands in its span in the links cell.
+    ''' </summary>
+    <Theory>
+    <InlineData("2-col vertical table", "map.html")>
+    <InlineData("Multi-page A-Z, 2-col", "mapa.html")>
+    Public Sub UnlinkedAddressWithCssOpensNoCellOfItsOwn(ByVal format As String, ByVal file As String)
+        Dim folder As String = NewFolder()
+        Dim site As Integer = NewMapSite(folder)
+        TestDb.Exec("UPDATE tblDefineSite SET formattype = @p0, categories = 0, url = 1, urlhyperlink = 0, usecssurl = 1, cssurl = 'addr' WHERE recid = @p1", format, site)
+
+        CreateMap(site)
+
+        Dim page As String = System.IO.File.ReadAllText(Path.Combine(folder, file))
+        Assert.Contains("<span class=""addr"">" & vbCrLf & "http://www.example.com/docs/a.html" & vbCrLf & "</span>", page)
+        Assert.Equal(Regex.Matches(page, "<td").Count, Regex.Matches(page, "</td>").Count)
+        Directory.Delete(folder, True)
     End Sub
 
     <Fact>

@@ -44,6 +44,7 @@ Public Class PdfTests
             Assert.Equal("", pdf.Title)
             Assert.Equal("", pdf.Author)
             Assert.Equal("", pdf.BodyText)
+            Assert.NotEqual("", pdf.ErrorMessage)
         Finally
             System.IO.File.Delete(file)
         End Try

@@ -18,6 +18,9 @@ Public Class Form1
             Dim title As String = pdfInfo.getTitle
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+        Finally
+            ' The document is released whether extraction succeeded or threw.
+            doc.close()
         End Try
     End Sub
 

@@ -22,7 +22,8 @@ Public Class clsPDFConvert
             'Creates an instance of the PDFTextStripper class
             stripper = New util.PDFTextStripper
 
-            ' Load failures bypass the inner block; the outer Catch leaves all three values empty.
+            ' Load failures bypass the inner block; the outer Catch leaves all three values empty
+            ' and keeps the error.
             doc = pdmodel.PDDocument.load(m_strFileName)
             Try
                 m_strBodyText = stripper.getText(doc)
@@ -48,7 +49,8 @@ Public Class clsPDFConvert
                 ' Finally releases the document even when extraction throws.
                 doc.close()
             End Try
-        Catch
+        Catch ex As Exception
+            m_strError = ex.Message
             m_strBodyText = ""
             m_strAuthor = ""
             m_strTitle = ""

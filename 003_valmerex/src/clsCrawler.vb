@@ -465,14 +465,15 @@ Public Class clsCrawler
                         End If
                         If bolThisFolder = False Then
                             'check if already added to db in this session and if contained within a completedLinks
-                            If InStr(strArrPageURLs2, strCurrentLink) = 0 And strCurrentLink <> pageURL And InStr(strCurrentLink, m_strSiteBaseRoot) <> 0 And InStr(strCurrentLink, "javascript:") = 0 And isInCompleted(m_strCompleteLinks, strCurrentLink, m_bolCaseSensitive) = False Then
+                            If InStr(strArrPageURLs2 & "|", "|" & strCurrentLink & "|") = 0 And strCurrentLink <> pageURL And InStr(strCurrentLink, m_strSiteBaseRoot) <> 0 And InStr(strCurrentLink, "javascript:") = 0 And isInCompleted(m_strCompleteLinks, strCurrentLink, m_bolCaseSensitive) = False Then
 
                                 ' directories to exclude so get them out
                                 bolDirExclude = False
                                 If m_strDirExclude <> "" Then
                                     For Each strThisFile In m_strArrDirExclude
-                                        ' exclude directories must be relative from the root
-                                        If InStr(strCurrentLink.ToLower(), Trim(strThisFile).ToLower()) > 0 Then
+                                        ' exclude directories must be relative from the root; an empty entry
+                                        ' (a trailing newline or ",,") excludes nothing
+                                        If Trim(strThisFile) <> "" AndAlso InStr(strCurrentLink.ToLower(), Trim(strThisFile).ToLower()) > 0 Then
                                             bolDirExclude = True
                                             Exit For
                                         End If
@@ -699,7 +700,7 @@ Public Class clsCrawler
         Dim strTextB As String
         Dim strTextC As String
 
-        intPos = strText.IndexOf("&" & strSessionName)
+        intPos = strText.IndexOf("&amp;" & strSessionName)
 
         ' try to find SESSION=[SOMETHING]
         If intPos > 0 Then
@@ -853,13 +854,13 @@ Public Class clsCrawler
         Try
             Dim pages As MatchCollection
             If caseSensitive Then
-                ' The link is escaped so "." and "?" match literally. The search is a substring
-                ' match, so "a.asp" is found inside "a.aspx". An exception leaves the result
-                ' False.
-                Dim objReg As New Regex(Regex.Escape(test))
+                ' The link is escaped so "." and "?" match literally. Only a whole entry between
+                ' pipes matches, so "a.asp" is not found inside "a.aspx". An exception leaves the
+                ' result False.
+                Dim objReg As New Regex("(^|\|)" & Regex.Escape(test) & "(\||$)")
                 pages = objReg.Matches(completedLinks)
             Else
-                Dim objReg As New Regex(Regex.Escape(test), RegexOptions.IgnoreCase)
+                Dim objReg As New Regex("(^|\|)" & Regex.Escape(test) & "(\||$)", RegexOptions.IgnoreCase)
                 pages = objReg.Matches(completedLinks)
             End If
 

@@ -14,7 +14,9 @@ Public MustInherit Class clsCrawlerWrapperBase
     Protected MustOverride Sub doTask()
 
     Public Sub start()
-        m_objThread = New Thread(AddressOf doTask)
+        ' The crawler follows links by recursion, one level a page in a chain of new pages, so
+        ' the thread gets a stack far larger than the default.
+        m_objThread = New Thread(AddressOf doTask, 256 * 1024 * 1024)
         m_objThread.IsBackground = False
         m_objThread.Start()
     End Sub

@@ -97,9 +97,9 @@ Public Class clsLinks
             End If
             For i = 0 To tblFolders.Rows.Count - 1
                 strFoldername = tblFolders.Rows(i)("folder").ToString()
-                ' DISTINCT keeps the keys unique, so Hashtable.Add does not throw on a repeat. A
-                ' NULL folder becomes "".
-                listFoldersInTblIndex.Add(strFoldername, strFoldername)
+                ' A NULL folder becomes "", the same key as an empty folder, so the key is set,
+                ' not added: a repeat does not throw.
+                listFoldersInTblIndex(strFoldername) = strFoldername
             Next
         Else
             If loggingState = "true" Then
@@ -172,11 +172,12 @@ Public Class clsLinksSiteMap
         Dim strSQL As String
 
         strURL = strURL.Replace("'", "''")
-        strTitle = strTitle.Replace("'", "''")
         ' A title over 255 characters keeps its first 254: a 300-character title is stored as 254.
+        ' The cut comes before quotes are doubled, so a doubled quote is never cut in half.
         If strTitle.Length > 255 Then
             strTitle = strTitle.Substring(0, 254)
         End If
+        strTitle = strTitle.Replace("'", "''")
         strMetaDescription = strMetaDescription.Replace("'", "''")
         strExtract = strExtract.Replace("'", "''")
         strFolder = Replace(strFolder, "'", "''")

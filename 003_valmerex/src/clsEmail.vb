@@ -57,16 +57,15 @@ Public Class clsEmail
             oMsg.Subject = m_strSubject
             oMsg.Body = m_strBody
 
-            ' The attachment is optional, and a file that does not exist is skipped. An empty
-            ' filename makes FileInfo throw, which becomes the returned error and no message is
-            ' sent.
-            Dim file As New FileInfo(m_strFilename)
+            ' The attachment is optional: an empty filename or a file that does not exist is
+            ' skipped.
+            Dim file As FileInfo = If(m_strFilename = "", Nothing, New FileInfo(m_strFilename))
 
-            If file.Exists Then
+            If file IsNot Nothing AndAlso file.Exists Then
                 oMsg.Attachments.Add(New Attachment(m_strFilename))
             End If
 
-            Dim oSmptClient As New SmtpClient(m_strSMTPServer)
+            Using oSmptClient As New SmtpClient(m_strSMTPServer)
 
             ' Credentials are set only when a username is given. Otherwise the client keeps its
             ' default settings.
@@ -77,6 +76,7 @@ Public Class clsEmail
             End If
 
             oSmptClient.Send(oMsg)
+            End Using
             End Using
 
         Catch ex As System.Exception

@@ -374,7 +374,8 @@ Public Class clsFTP
 
         Dim url As String
 
-        If ftpHost.Substring(ftpHost.Length() - 1, 1) = "/" Then
+        ' An empty host is left to the request below, which fails inside the Try.
+        If ftpHost <> "" AndAlso ftpHost.Substring(ftpHost.Length() - 1, 1) = "/" Then
             ftpHost = ftpHost.Substring(0, ftpHost.Length() - 1)
         End If
 
@@ -406,11 +407,12 @@ Public Class clsFTP
                 reqFTP.Credentials = New NetworkCredential(Username, Password, m_strDomain)
             End If
 
-            Dim response As WebResponse = reqFTP.GetResponse()
-            Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
+            ' The response and reader are closed also when reading the listing fails.
+            Using response As WebResponse = reqFTP.GetResponse(), reader As StreamReader = New StreamReader(response.GetResponseStream())
             Dim m_response As String
             m_response = reader.ReadToEnd()
             reader.Close()
+            End Using
 
         Catch ex As Exception
             m_strError = "Connection failed"

@@ -87,11 +87,11 @@ Public Class clsFormat
         strSQL = strSQL & " FROM tbldefinesite WHERE recid = " & m_intSite_id
         '** retrieve data
         rstFormat = DBHelper.DataTable(strSQL)
-        ' The error text is read straight after the query. An empty string is the only test for
-        ' success; the row count is never checked.
+        ' The error text is read straight after the query. A site with no row keeps the
+        ' defaults and is logged like an error.
         strError = DBHelper.errorMessage
         '** no error, then assign variables
-        If strError = "" Then
+        If strError = "" AndAlso rstFormat.Rows.Count > 0 Then
             '** update state values
             m_title = rstFormat.Rows(0)("title")
             ' The Boolean columns are assigned with no DBNull check. With Option Strict Off, a

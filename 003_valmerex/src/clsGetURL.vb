@@ -69,7 +69,7 @@ Public Class clsGetURL
                 clsOT.DownloadFile(url, UserAgent, ext, m_strWindows_UserName, m_strWindows_Password, m_strWindows_Domain, m_bolWindowsAuth)
 
                 If clsOT.errorMessage.ToString() = "" Then
-                    If (ext = ".doc") Or (ext = ".xls") And (ext = ".rtf") And (ext = ".pdf") Then
+                    If (ext = ".doc") Or (ext = ".xls") Or (ext = ".rtf") Or (ext = ".pdf") Then
                         content = clsOT.FileContent()
                     End If
 
@@ -96,7 +96,7 @@ Public Class clsGetURL
                 clsOT.DownloadFile(url, UserAgent, ext, m_strWindows_UserName, m_strWindows_Password, m_strWindows_Domain, m_bolWindowsAuth)
 
                 If clsOT.errorMessage.ToString() = "" Then
-                    If (ext = ".doc") Or (ext = ".xls") And (ext = ".rtf") And (ext = ".pdf") Then
+                    If (ext = ".doc") Or (ext = ".xls") Or (ext = ".rtf") Or (ext = ".pdf") Then
                         content = clsOT.FileContent()
                     End If
 
@@ -199,6 +199,9 @@ Public Class clsGetURL
 
         Dim retData As String = ""
         Dim strStatusCode As String = ""
+        Dim Response As HttpWebResponse = Nothing
+        ' A failed request leaves no status from an earlier page of this instance.
+        m_statusCode = CType(0, System.Net.HttpStatusCode)
 
         Try
 
@@ -218,8 +221,8 @@ Public Class clsGetURL
             Request.UserAgent = UserAgent
 
             ' GetResponse throws a WebException for 4xx and 5xx replies. Those reach the Catch,
-            ' leaving m_statusCode at its earlier value and strStatusCode as "".
-            Dim Response As HttpWebResponse = Request.GetResponse()
+            ' leaving m_statusCode at 0 and strStatusCode as "".
+            Response = Request.GetResponse()
 
             strStatusCode = Response.StatusDescription
             m_statusCode = Response.StatusCode
@@ -301,6 +304,9 @@ Public Class clsGetURL
                 End If
 
             End If
+        Finally
+            ' Closing the response closes its stream too, also when reading failed.
+            If Response IsNot Nothing Then Response.Close()
         End Try
 
         Return retData

@@ -165,14 +165,14 @@ Public Class clsHTML
             End If
         End Try
 
-        ' The value is cut before its last quote, whichever kind comes last. A quote at index 0
-        ' alone does not trigger the cut.
+        ' A value that still ends in a quote (a doubled closing quote) loses it; quotes inside
+        ' the text, such as an apostrophe, stay.
         Dim intChar1, intChar2 As Integer
         Try
             If strResult <> "" Then
                 intChar1 = strResult.LastIndexOf("'")
                 intChar2 = strResult.LastIndexOf("""")
-                If intChar1 > 0L Or intChar2 > 0L Then
+                If intChar1 = strResult.Length - 1 Or intChar2 = strResult.Length - 1 Then
                     If intChar1 > intChar2 Then
                         strResult = strResult.Substring(0, intChar1)
                     Else

@@ -310,10 +310,9 @@ Public Class clsHTMLSiteMap
         End If
 
         ' delete the existing a to z files
-        For iCell = 0 To alphabet.Length - 2
-            ' Old a-z pages are removed first, so a letter with no rows in this run keeps no page
-            ' from an earlier run. The loop covers indices 0 to 25; the "nos" entry at index 26 is
-            ' handled only by the truncate step in the page loop.
+        For iCell = 0 To alphabet.Length - 1
+            ' Old a-z and "nos" pages are removed first, so a letter with no rows in this run keeps
+            ' no page from an earlier run.
             strAtoZ = o.addLetterToFileName(m_strHTMLSiteMapFilename, alphabet(iCell))
             o.deleteFile(strAtoZ)
         Next
@@ -383,20 +382,19 @@ Public Class clsHTMLSiteMap
                     For Each dr As DataRow In drFound
 
                         Dim row As DataRow = dt.NewRow
-                        ' Each matched row is copied into dt, and every copied column must hold a
-                        ' value. CType of DBNull to Integer or String throws InvalidCastException,
-                        ' and that ends the whole build.
+                        ' Each matched row is copied into dt. A NULL description, extract or folder
+                        ' is copied as an empty string.
                         iSite_ID = CType(dr.Item("site_id"), Integer)
                         row("site_id") = iSite_ID
                         strURL = CType(dr.Item("url"), String)
                         row("url") = strURL
                         strPagetitle = CType(dr.Item("pagetitle"), String)
                         row("pagetitle") = strPagetitle
-                        strMetadescription = CType(dr.Item("metadescription"), String)
+                        strMetadescription = dr.Item("metadescription").ToString
                         row("metadescription") = strMetadescription
-                        strPageExtract = CType(dr.Item("pageextract"), String)
+                        strPageExtract = dr.Item("pageextract").ToString
                         row("pageextract") = strPageExtract
-                        strFolder = CType(dr.Item("folder"), String)
+                        strFolder = dr.Item("folder").ToString
                         row("folder") = strFolder
 
                         dt.Rows.Add(row)
@@ -835,8 +833,8 @@ Public Class clsHTMLSiteMap
         End If
 
         ' delete the existing a to z files
-        For iCell = 0 To alphabet.Length - 2
-            ' As in CreateFile3, only indices 0 to 25 (a to z) are deleted here.
+        For iCell = 0 To alphabet.Length - 1
+            ' As in CreateFile3, a to z and "nos" are all deleted here.
             strAtoZ = o.addLetterToFileName(m_strHTMLSiteMapFilename, alphabet(iCell))
             o.deleteFile(strAtoZ)
         Next
@@ -889,19 +887,18 @@ Public Class clsHTMLSiteMap
                     For Each dr As DataRow In drFound
 
                         Dim row As DataRow = dt.NewRow
-                        ' Every copied column must be non-null, because CType of DBNull throws
-                        ' InvalidCastException.
+                        ' A NULL description, extract or folder is copied as an empty string.
                         iSite_ID = CType(dr.Item("site_id"), Integer)
                         row("site_id") = iSite_ID
                         strURL = CType(dr.Item("url"), String)
                         row("url") = strURL
                         strPagetitle = CType(dr.Item("pagetitle"), String)
                         row("pagetitle") = strPagetitle
-                        strMetadescription = CType(dr.Item("metadescription"), String)
+                        strMetadescription = dr.Item("metadescription").ToString
                         row("metadescription") = strMetadescription
-                        strPageExtract = CType(dr.Item("pageextract"), String)
+                        strPageExtract = dr.Item("pageextract").ToString
                         row("pageextract") = strPageExtract
-                        strFolder = CType(dr.Item("folder"), String)
+                        strFolder = dr.Item("folder").ToString
                         row("folder") = strFolder
 
                         dt.Rows.Add(row)
@@ -1176,7 +1173,6 @@ Public Class clsHTMLSiteMap
                                     If format.url And Not format.urlLink Then
                                         If format.useCssURL Then
                                             strsitemap = strsitemap & "<span class=" & Chr(34) & format.cssURL & Chr(34) & ">" & vbCrLf
-                                            strsitemap = strsitemap & "<td valign=" & Chr(34) & "top" & Chr(34) & " class=" & Chr(34) & format.cssURL & Chr(34) & ">" & vbCrLf
                                             strsitemap = strsitemap & dt.Rows(iRec)("url").ToString & vbCrLf
                                             strsitemap = strsitemap & "</span>" & vbCrLf
                                             strsitemap = strsitemap & "<br/>" & vbCrLf
@@ -1522,7 +1518,6 @@ Public Class clsHTMLSiteMap
                             If format.url And Not format.urlLink Then
                                 If format.useCssURL Then
                                     mystr = mystr & "<span class=" & Chr(34) & format.cssURL & Chr(34) & ">" & vbCrLf
-                                    mystr = mystr & "<td valign=" & Chr(34) & "top" & Chr(34) & " class=" & Chr(34) & format.cssURL & Chr(34) & ">" & vbCrLf
                                     mystr = mystr & map.Rows(iRec)("url").ToString & vbCrLf
                                     mystr = mystr & "</span>" & vbCrLf
                                     mystr = mystr & "<br/>" & vbCrLf

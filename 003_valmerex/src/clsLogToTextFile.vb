@@ -39,7 +39,8 @@ Public Class clsLogToTextFile
                 Dim o_dbLogTable As New clsLogTable
                 o_dbLogTable.AddToTable("Error in logging to text file [clsLogToTextFile, AddText]", ioe.Message)
                 Dim o_logfile As New clsLogToTextFile
-                o_logfile.AddText("Error in logging to text file [clsLogToTextFile, AddText] " & Now() & " " & ioe.Message & vbCrLf, CurDir() & "\error.txt")
+                ' A failure to write error.txt itself is not written to error.txt again.
+                If filename <> CurDir() & "\error.txt" Then o_logfile.AddText("Error in logging to text file [clsLogToTextFile, AddText] " & Now() & " " & ioe.Message & vbCrLf, CurDir() & "\error.txt")
             End If
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Finally

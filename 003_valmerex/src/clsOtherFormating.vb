@@ -91,7 +91,7 @@ Public Class clsOtherFormating
 #Region " Public Constructors "
 
     ''' <summary>
-    ''' Reads row 0 only, so a site id with no matching row throws. On a database error every field
+    ''' Reads row 0 only. On a database error, or for a site id with no matching row, every field
     ''' keeps its default: strings stay Nothing, numbers 0 and flags False.
     ''' </summary>
     Public Sub New(ByVal site_id As Integer)
@@ -110,7 +110,7 @@ Public Class clsOtherFormating
         m_dtLocalTable = dbHelper.DataTable(strSql)
         strError = dbHelper.errorMessage
 
-        If strError = "" Then
+        If strError = "" AndAlso m_dtLocalTable.Rows.Count > 0 Then
             'Map to local variables
             If IsDBNull(m_dtLocalTable.Rows(0)("metatagmap")) Then
                 m_strMetaTagDescription = ""

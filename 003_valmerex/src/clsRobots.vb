@@ -149,11 +149,10 @@ Public Class clsRobots
 
                 End If
 
-                ' Inside the group the word disallow, in any case, and every colon are stripped,
-                ' so "Disallow: /private/" adds "/private/".
-                If foundMatch AndAlso s.ToLower.IndexOf("user-agent") = -1 Then
-                    Dim matchstring As String = System.Text.RegularExpressions.Regex.Replace(s, "disallow", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                    matchstring = System.Text.RegularExpressions.Regex.Replace(matchstring, ":", "")
+                ' Inside the group only Disallow lines count: the field name and a trailing comment
+                ' are stripped, so "Disallow: /private/ # old" adds "/private/".
+                If foundMatch AndAlso s.ToLower.IndexOf("user-agent") = -1 AndAlso System.Text.RegularExpressions.Regex.IsMatch(s, "^\s*disallow\s*:", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+                    Dim matchstring As String = System.Text.RegularExpressions.Regex.Replace(s, "^\s*disallow\s*:|#.*$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                     If matchstring.Trim <> "" Then
                         disallowedstrings = disallowedstrings + "," + matchstring.Trim()
                     End If

@@ -50,8 +50,10 @@ Public Class clsValidateXML
             err_message = "Validation error : " & ex.Message & "LineNumber = " & ex.LineNumber.ToString & " LinePosition = " & ex.LinePosition.ToString
         Catch ex As XmlSchemaException
             err_message = "Validation error : " & ex.Message & "LineNumber = " & ex.LineNumber.ToString & " LinePosition = " & ex.LinePosition.ToString
+        Finally
+            reader1.Close()
+            reader.Close()
         End Try
-        reader1.Close()
 
         validateXML = err_message
     End Function

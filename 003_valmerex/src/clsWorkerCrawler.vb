@@ -109,11 +109,10 @@ Public Class clsWorkerCrawler : Inherits clsCrawlerWrapperBase
 
             For i = 0 To non_dtCrawl.Rows.Count - 1
 
-                ' Exit For ends the whole crawl loop, so sites after a badly set up row are not
-                ' crawled in this run.
+                ' A badly set up row is skipped; the sites after it are still crawled.
                 If non_dtCrawl.Rows(i)("rootsite").ToString = "" Or non_dtCrawl.Rows(i)("rootpage").ToString = "" Then
                     RaiseEvent OnDisplayWorker("Site is not set up correctly - no root site or root page", False)
-                    Exit For
+                    Continue For
                 End If
 
                 'Delete site url details from link table

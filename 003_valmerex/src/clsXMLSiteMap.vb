@@ -47,6 +47,7 @@ Public Class clsXMLSiteMap
         Dim strError As String = ""
         Dim strSql As String
         m_intSite_id = site_id
+        m_strError = ""
 
         strSql = " SELECT notify, sitemapfilename, outputfolder, changefrequency, filelastmod, datelastmod, "
         strSql = strSql & "priority, ftpsitemap, host, port, name, pw, remotepath, usepassive, usegzip FROM tblDefineSite "
@@ -135,7 +136,7 @@ Public Class clsXMLSiteMap
             End If
             ' A NULL priority defaults to 0.8.
             If IsDBNull(objSiteTable.Rows(0)("priority")) Then
-                lngPriority = CSng("0.8")
+                lngPriority = 0.8F
             Else
                 lngPriority = CSng(objSiteTable.Rows(0)("priority"))
             End If

@@ -60,7 +60,7 @@ Partial Class ctrlInstructions
         'lblWebSite
         '
         Me.lblWebSite.AutoSize = True
-        Me.lblWebSite.LinkArea = New System.Windows.Forms.LinkArea(21, 0)
+        Me.lblWebSite.LinkArea = New System.Windows.Forms.LinkArea(0, 21)
         Me.lblWebSite.Location = New System.Drawing.Point(6, 138)
         Me.lblWebSite.Name = "lblWebSite"
         Me.lblWebSite.Size = New System.Drawing.Size(114, 17)

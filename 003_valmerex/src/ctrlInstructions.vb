@@ -13,6 +13,8 @@ Public Class ctrlInstructions
         Try
             lblWebSite.Text = "Web Site http://www.crawlhome.example/"
             lblWebSite.Links(0).LinkData = "http://www.crawlhome.example/"
+            ' The designer's link covers the old text; it gives way to the address's own link.
+            lblWebSite.Links.Clear()
             lblWebSite.Links.Add(9, 29, "http://www.crawlhome.example/")
         Catch
         End Try

@@ -13,6 +13,12 @@ Public Class ctrlListBox
     'This method is used to add a string to the TextBox contained
     'within the VBScrollList user control.
     Public Sub ScrollList_AddText(ByVal text As String)
+        ' A worker thread hands its values to the UI thread, so two threads adding at once
+        ' cannot overwrite each other's text in the shared fields.
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String)(AddressOf ScrollList_AddText), text)
+            Return
+        End If
 
         'set member variable to string
         m_strText = text

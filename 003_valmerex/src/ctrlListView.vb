@@ -26,6 +26,12 @@ Public Class ctrlListView
     'within the VBScrollList user control.
     '
     Public Sub ScrollList_AddText(ByVal text As String, ByVal state As Boolean)
+        ' A worker thread hands its values to the UI thread, so two threads adding at once
+        ' cannot overwrite each other's text in the shared fields.
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String, Boolean)(AddressOf ScrollList_AddText), text, state)
+            Return
+        End If
 
         'set member variable to string
         m_strText = text

@@ -52,13 +52,16 @@ Partial Public Class ctrlSiteSetUp
 
             data = dbHelper.DataTable(strSQL)
             strError = dbHelper.errorMessage
+            If strError <> "" Then
+                MsgBox(strError & " " & strSQL)
+            End If
 
             txtLayout.DataSource = data
             txtLayout.DisplayMember = "description"
             txtLayout.ValueMember = "recid"
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
         cmbSortOrder.Items.Add(sortorder.strA_Z)

@@ -352,7 +352,8 @@ Partial Public Class ctrlSiteSetUp
             ' do nothing after all we need a file extension
         Else
             strExtension = Mid(strRootPage, intCounter)
-            If Len(strExtension) = 4 Then
+            ' Three or four letters after the dot, as in .htm, .html or .aspx.
+            If Len(strExtension) = 4 Or Len(strExtension) = 5 Then
                 ' do nothing as this is usually correct unless site is a script generated one in which page, a.html?6347&63h=1661
             Else
                 MessageBox.Show("Have you entered a file extenstion for the root page url", "Caution", MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)

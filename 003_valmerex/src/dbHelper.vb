@@ -386,7 +386,8 @@ Public Class dbHelper
         Dim databaseConnection As String = valmerex.databaseConnection
 
         If isSQLServer = True Then
-            Dim conn As New SqlConnection(databaseConnection)
+            ' The connection is closed when the update ends, also when it throws.
+            Using conn As New SqlConnection(databaseConnection)
             conn.Open()
             Dim da As New SqlDataAdapter(sql, conn)
             ' The builder is never read, but creating it attaches it to da. Without it, Update has
@@ -397,14 +398,16 @@ Public Class dbHelper
             ' Every item in changedrows must be a DataRow or ToArray throws. Each row is sent as
             ' an insert, update or delete according to its RowState.
             da.Update(rows)
+            End Using
         Else
-            Dim conn As New OleDbConnection(databaseConnection)
+            Using conn As New OleDbConnection(databaseConnection)
             conn.Open()
             Dim da As New OleDbDataAdapter(sql, conn)
             Dim cmd As New OleDbCommandBuilder(da)
             ' Send the changed rows to the database.
             Dim rows() As DataRow = changedrows.ToArray(GetType(DataRow))
             da.Update(rows)
+            End Using
         End If
     End Sub
 

@@ -18,21 +18,21 @@ Public Class frmChangeColor
             End With
             Dim strR, strG, strB, strHexa As String
 
-            ' Hex returns "0" for zero, so zero channels are padded to "00".
+            ' Hex returns one digit below 16, so every channel is padded to two, e.g. "0A".
             If r = 0 Then
                 strR = "00"
             Else
-                strR = Hex(r)
+                strR = Hex(r).PadLeft(2, "0"c)
             End If
             If g = 0 Then
                 strG = "00"
             Else
-                strG = Hex(g)
+                strG = Hex(g).PadLeft(2, "0"c)
             End If
             If b = 0 Then
                 strB = "00"
             Else
-                strB = Hex(b)
+                strB = Hex(b).PadLeft(2, "0"c)
             End If
 
             ' Built as "#RRGGBB", e.g. R=255, G=0, B=128 gives "#FF0080".

@@ -298,7 +298,8 @@ Public Class frmChangeLayout
     ''' </summary>
     Private Sub txtSize_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSize.LostFocus
         Dim intTest As Integer
-        If txtSize.Text = "" Then intTest = 0
+        ' An empty box means no size, which needs no warning.
+        If txtSize.Text = "" Then Exit Sub
         Try
             intTest = CInt(txtSize.Text)
         Catch ex As Exception

@@ -71,30 +71,8 @@ Public Class frmEmail
             fromaddress = Me.txtFromAddress.Text
             toaddress = Me.txtToAddress.Text
 
-            If smtpserver <> "" Then
-                ' Single quotes are doubled so the value can sit inside a quoted SQL literal, e.g.
-                ' O'Neil becomes O''Neil.
-                smtpserver = Replace(Me.txtSMTPServername.Text, "'", "''")
-            End If
-
-            If smtpuser <> "" Then
-                smtpuser = Replace(Me.txtSMTPUsername.Text, "'", "''")
-            End If
-
-            If smtppass <> "" Then
-                smtppass = Replace(Me.txtSMTPPassword.Text, "'", "''")
-            End If
-
-            If fromaddress <> "" Then
-                fromaddress = Replace(Me.txtFromAddress.Text, "'", "''")
-            End If
-
-            If toaddress <> "" Then
-                toaddress = Replace(Me.txtToAddress.Text, "'", "''")
-            End If
-
-            ' The caps apply to the escaped text, so doubled quotes count toward the 50 or 100
-            ' characters.
+            ' The caps apply to the typed text, before quotes are doubled, so a doubled quote is
+            ' never cut in half.
             If smtpserver.Length > 50 Then
                 smtpserver = smtpserver.Substring(0, 50)
             End If
@@ -109,6 +87,28 @@ Public Class frmEmail
             End If
             If toaddress.Length > 100 Then
                 toaddress = toaddress.Substring(0, 100)
+            End If
+
+            If smtpserver <> "" Then
+                ' Single quotes are doubled so the value can sit inside a quoted SQL literal, e.g.
+                ' O'Neil becomes O''Neil.
+                smtpserver = Replace(smtpserver, "'", "''")
+            End If
+
+            If smtpuser <> "" Then
+                smtpuser = Replace(smtpuser, "'", "''")
+            End If
+
+            If smtppass <> "" Then
+                smtppass = Replace(smtppass, "'", "''")
+            End If
+
+            If fromaddress <> "" Then
+                fromaddress = Replace(fromaddress, "'", "''")
+            End If
+
+            If toaddress <> "" Then
+                toaddress = Replace(toaddress, "'", "''")
             End If
 
             ' Subject and body are fixed here and are not editable on the form.

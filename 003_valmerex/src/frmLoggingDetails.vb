@@ -108,13 +108,15 @@ Public Class frmLoggingDetails
 
         Set(ByVal Value As Integer)
 
-            ' i need to check if the data source is set to avoid problems 
-            If m_loggings Is Nothing Then
+            ' i need to check if the data source is set to avoid problems; with no table or no
+            ' rows there is no position to show
+            If m_loggings Is Nothing OrElse LoggingCount = 0 Then
                 ButtonFirst.Enabled = False
                 ButtonPrevious.Enabled = False
                 ButtonNext.Enabled = False
                 Buttonlast.Enabled = False
                 lblPosition.Text = ""
+                Exit Property
             End If
 
             ' and now the code to disable the Previous and First Position button

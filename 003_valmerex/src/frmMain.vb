@@ -454,7 +454,7 @@ Public Class frmMain
         Catch
         End Try
 
-        If IsDBNull(Worker) Then
+        If Worker IsNot Nothing Then
             Worker.Stop()
         End If
 
@@ -470,7 +470,7 @@ Public Class frmMain
 
         ' If a sub is stop for a site during a download has occurred, need to set all not checked_out too
         ' must check as may have called exit without running any sites for first time since starting program
-        If IsDBNull(Worker) Then
+        If Worker IsNot Nothing Then
             Worker.Stop()
         End If
         Me.Close()

@@ -96,6 +96,8 @@ Public Class frmPing
     '
     Private Sub UpdateData()
         Dim objTable As DataTable = CType(dgPing.DataSource, DataTable)
+        ' A table that could not be loaded was never shown, so there is nothing to save.
+        If objTable Is Nothing Then Exit Sub
         ' The row still being edited is committed first, so its changes count as well.
         BindingContext(objTable).EndCurrentEdit()
         '

@@ -10,8 +10,10 @@ Public Class frmStyleSheet
     Public Event UpdateStyle()
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        If Me.txtURLStylesheet.Text = "http://" Or Me.txtPCStyleSheet.Text = "" Then
+        If Me.txtURLStylesheet.Text = "http://" Or Me.txtURLStylesheet.Text = "" Or Me.txtPCStyleSheet.Text = "" Then
             MessageBox.Show("Enter both fields - the location of the stylesheet on your PC and the full URL on your web server", "Error")
+            ' The dialog stays open so the missing field can be filled in.
+            Exit Sub
         Else
             Me.UpdateDb(Me.txtURLStylesheet.Text)
             ' UpdateStyle is raised only when both fields are filled, after UpdateDb has been

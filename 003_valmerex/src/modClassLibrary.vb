@@ -27,12 +27,14 @@ Public Class clsOtherFileTypes
                 objWebClient.Credentials = New System.Net.NetworkCredential(Windows_UserName, Windows_Password, Windows_Domain)
             End If
             objWebClient.DownloadFile(url, m_strTempFile)
-            objWebClient.Dispose()
 
         Catch ex As Exception
             ' Errors are not thrown. Callers check errorMessage, and the temp path may name a file
             ' that was never written.
             m_strError = ex.Message
+        Finally
+            ' The client is released whether the download worked or threw.
+            If objWebClient IsNot Nothing Then objWebClient.Dispose()
         End Try
     End Sub
 
@@ -76,15 +78,20 @@ Public Class clsOtherFileTypes
         Try
             Dim request As Net.WebRequest
             request = Net.WebRequest.Create(url)
-            request.Timeout = 60
+            ' Milliseconds: one minute.
+            request.Timeout = 60000
             Dim response As Net.WebResponse = request.GetResponse()
             Dim sr As New System.IO.StreamReader(response.GetResponseStream())
             Dim content As String = sr.ReadToEnd()
+            sr.Close()
+            response.Close()
             Dim strFilePath As String = CurDir() & "\downloads\" & System.IO.Path.GetRandomFileName & ext
             Dim fs As New System.IO.FileStream(strFilePath, IO.FileMode.Create, IO.FileAccess.Write)
             Dim objStreamWriter As New System.IO.StreamWriter(fs)
             objStreamWriter.Write(content)
             objStreamWriter.Flush()
+            ' Closing the writer closes the file, so it can be read and then deleted.
+            objStreamWriter.Close()
             Dim spicelogic As New clsSpiceLogic
             m_strText = spicelogic.returnText(strFilePath)
             System.IO.File.Delete(strFilePath)

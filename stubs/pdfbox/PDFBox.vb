@@ -17,7 +17,8 @@ Namespace org.pdfbox.pdmodel
         End Function
 
         Public Sub close()
-            Document.Dispose()
+            ' A document that was never loaded has nothing to release.
+            If Document IsNot Nothing Then Document.Dispose()
         End Sub
     End Class
 

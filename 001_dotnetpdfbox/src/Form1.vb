@@ -6,7 +6,7 @@ Public Class Form1
     ''' </summary>
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim doc As New org.pdfbox.pdmodel.PDDocument
-        Dim pdfInfo As New org.pdfbox.pdmodel.PDDocumentInformation
+        Dim pdfInfo As org.pdfbox.pdmodel.PDDocumentInformation
         Dim author As String
         Dim stripper As New org.pdfbox.util.PDFTextStripper()
         Try

@@ -16,7 +16,7 @@ Public Class clsPDFConvert
 
         Try
             Dim doc
-            Dim pdfInfo As New pdmodel.PDDocumentInformation
+            Dim pdfInfo As pdmodel.PDDocumentInformation
             Dim stripper As util.PDFTextStripper
 
             'Creates an instance of the PDFTextStripper class

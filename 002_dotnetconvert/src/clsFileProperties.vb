@@ -16,17 +16,14 @@ Public Class clsFileProperties
         Dim folder As String = CurDir() & "\downloads"
 
         Dim SearchForFile As String
-        Dim Verb As String
+        Dim ItemName As String
 
         Dim objShell As Object
         Dim objShellFolder As Object
         Dim objFolderItem, objShellFolderItem As Object
-        Dim strTitle As Object
 
         Dim fso As Object
 
-        Dim blnFound As Boolean
-        blnFound = False
         Try
             fso = CreateObject("Scripting.FileSystemObject")
 
@@ -35,7 +32,7 @@ Public Class clsFileProperties
                 SearchForFile = folder & "\" & objShellFolderItem.name
                 ' Try to find the file.
                 If SearchForFile = filename OrElse SearchForFile = folder & "\" & filename Then
-                    Verb = objShellFolderItem.Name
+                    ItemName = objShellFolderItem.Name
 
                     ' Start up the Shell and create a folder object which represents
                     ' the search path
@@ -44,10 +41,9 @@ Public Class clsFileProperties
 
                     ' ParseName takes a name relative to the shell folder, so the bare name is
                     ' passed.
-                    objFolderItem = objShellFolder.ParseName(Verb)
-                    strTitle = objShellFolder.GetDetailsOf(objFolderItem, _
-                       attributeNumber)
-                    m_strTitle = CStr(strTitle)
+                    objFolderItem = objShellFolder.ParseName(ItemName)
+                    m_strTitle = CStr(objShellFolder.GetDetailsOf(objFolderItem, _
+                       attributeNumber))
 
                     objFolderItem = Nothing
                     objShellFolder = Nothing

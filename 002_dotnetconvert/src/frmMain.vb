@@ -5,10 +5,8 @@ Public Class frmMain
         Dim fileProperties As New clsFileProperties
         ' Title is left Nothing when the file is not found or the lookup fails.
         fileProperties.Properties("test.doc", 21)
-        Dim title As String
-        title = fileProperties.title
 
-        MessageBox.Show(title)
+        MessageBox.Show(fileProperties.title)
     End Sub
 
 End Class

@@ -88,13 +88,13 @@ Public Class clsCreateFileIndexes
                 m_strSingle = "XML site map created : " & m_strFileName
             Else
                 ' C:\out\sitemap.xml gets the parts C:\out\sitemap_1.xml, C:\out\sitemap_2.xml, ...
-                Dim objFileName As New clsCreateFile
+                Dim objCreateFile As New clsCreateFile
                 Dim intSlash As Integer = Math.Max(InStrRev(m_strFileName, "\"), InStrRev(m_strFileName, "/"))
                 Dim lstParts As New List(Of String)
                 Dim lstFiles As New List(Of String)
                 Dim intPart As Integer
                 For intPart = 0 To (lstURLs.Count - 1) \ MAX_URLS
-                    lstFiles.Add(objFileName.addLetterToFileName(m_strFileName, "_" & (intPart + 1)))
+                    lstFiles.Add(objCreateFile.addLetterToFileName(m_strFileName, "_" & (intPart + 1)))
                     lstParts.Add(strRootSite & Mid(lstFiles(intPart), intSlash + 1))
                     WriteXML(lstFiles(intPart), "urlset", lstURLs.GetRange(intPart * MAX_URLS, Math.Min(MAX_URLS, lstURLs.Count - intPart * MAX_URLS)))
                 Next

@@ -72,7 +72,7 @@ Public Class clsFormat
         m_intSite_id = site_id
         m_strConnect = databaseConnection
 
-        Dim rstFormat As New DataTable
+        Dim rstFormat As DataTable
         Dim strSQL As String
         Dim strError As String
         '** initialize variable 

@@ -108,11 +108,10 @@ Public Class clsHTMLSiteMap
     Private Sub FTPHTMLSiteMap()
         Dim bFTP, bUsePassive As Boolean
 
-        Dim dr As New DataTable
+        Dim dt As DataTable
         Dim strSQL As String = ""
         Dim strErrorMessage As String = ""
         Dim ftpClient As New clsFTP
-        Dim strFullLocalFilename As String
         Dim strHTMLFilename As String
         Dim strHost As String
         Dim strPw As String
@@ -122,57 +121,57 @@ Public Class clsHTMLSiteMap
         Dim strErrorText As String
 
         strSQL = " SELECT ftpsitemap, host, port, name, pw, remotepath, htmlremotepath, usepassive FROM tblDefineSite WHERE recid = " & m_intSite_id
-        dr = dbHelper.DataTable(strSQL)
+        dt = dbHelper.DataTable(strSQL)
         strErrorMessage = dbHelper.errorMessage
 
         ' This needs a query without errors and exactly one settings row. Otherwise nothing is
         ' uploaded and nothing is reported.
-        If strErrorMessage = "" AndAlso dr.Rows.Count = 1 Then
+        If strErrorMessage = "" AndAlso dt.Rows.Count = 1 Then
             ' NULL settings fall back to "" for text and False for flags, so a NULL ftpsitemap
             ' disables uploading.
-            If IsDBNull(dr.Rows(0).Item("ftpsitemap")) Then
+            If IsDBNull(dt.Rows(0).Item("ftpsitemap")) Then
                 bFTP = False
             Else
-                bFTP = CBool(dr.Rows(0).Item("ftpsitemap"))
+                bFTP = CBool(dt.Rows(0).Item("ftpsitemap"))
             End If
 
-            If IsDBNull(dr.Rows(0).Item("host")) Then
+            If IsDBNull(dt.Rows(0).Item("host")) Then
                 strHost = ""
             Else
-                strHost = CType(dr.Rows(0).Item("host").ToString, String)
+                strHost = dt.Rows(0).Item("host").ToString
             End If
 
-            If IsDBNull(dr.Rows(0).Item("port")) Then
+            If IsDBNull(dt.Rows(0).Item("port")) Then
                 strPort = ""
             Else
-                strPort = CType(dr.Rows(0).Item("port").ToString, String)
+                strPort = dt.Rows(0).Item("port").ToString
             End If
 
-            If IsDBNull(dr.Rows(0).Item("name")) Then
+            If IsDBNull(dt.Rows(0).Item("name")) Then
                 strName = ""
             Else
-                strName = CType(dr.Rows(0).Item("name").ToString, String)
+                strName = dt.Rows(0).Item("name").ToString
             End If
 
-            If IsDBNull(dr.Rows(0).Item("pw")) Then
+            If IsDBNull(dt.Rows(0).Item("pw")) Then
                 strPw = ""
             Else
-                strPw = CType(dr.Rows(0).Item("pw").ToString, String)
+                strPw = dt.Rows(0).Item("pw").ToString
             End If
 
             ' The HTML pages are uploaded into htmlremotepath.
-            If IsDBNull(dr.Rows(0).Item("htmlremotepath")) Then
+            If IsDBNull(dt.Rows(0).Item("htmlremotepath")) Then
                 strRemotePath = ""
             Else
-                strRemotePath = CType(dr.Rows(0).Item("htmlremotepath").ToString, String)
+                strRemotePath = dt.Rows(0).Item("htmlremotepath").ToString
             End If
 
-            If IsDBNull(dr.Rows(0).Item("usepassive")) Then
+            If IsDBNull(dt.Rows(0).Item("usepassive")) Then
                 bUsePassive = False
             Else
                 ' The flag is converted from its string form, so the column must hold text CBool
                 ' accepts, such as "True", "False" or a number.
-                bUsePassive = CBool(dr.Rows(0).Item("usepassive").ToString)
+                bUsePassive = CBool(dt.Rows(0).Item("usepassive").ToString)
             End If
 
             If bFTP Then
@@ -181,12 +180,12 @@ Public Class clsHTMLSiteMap
                 strSQL = " SELECT filename FROM tblfilenameshtml WHERE site_id = " & m_intSite_id
                 ' This lists every page registered by the CreateFile methods, including each A-Z
                 ' letter page.
-                dr = dbHelper.DataTable(strSQL)
+                dt = dbHelper.DataTable(strSQL)
 
-                If dr.Rows.Count > 0 Then
+                If dt.Rows.Count > 0 Then
                     Dim iRec As Integer
 
-                    For iRec = 0 To CType(dr.Rows.Count - 1, Integer)
+                    For iRec = 0 To dt.Rows.Count - 1
                         ' The connection settings are reapplied before every file.
                         ftpClient.ftpHost = strHost
                         ftpClient.ftpPort = strPort
@@ -196,10 +195,10 @@ Public Class clsHTMLSiteMap
                         ftpClient.PassiveMode = bUsePassive
                         ftpClient.BandWidthReduction = 100
 
-                        If IsDBNull(dr.Rows(iRec).Item("filename")) Then
+                        If IsDBNull(dt.Rows(iRec).Item("filename")) Then
                             strHTMLFilename = ""
                         Else
-                            strHTMLFilename = dr.Rows(iRec).Item("filename").ToString
+                            strHTMLFilename = dt.Rows(iRec).Item("filename").ToString
                         End If
 
                         ' A NULL or empty filename is reported as a failed upload rather than
@@ -266,26 +265,17 @@ Public Class clsHTMLSiteMap
     Private Sub CreateFile3(ByVal map As DataTable, ByVal displaycategories As Boolean, ByVal siteToBeMapped As Integer, ByVal formatType As String)
         Dim strsitemap As String = ""
         Dim firsttimethrough As Boolean = True
-        Dim strCategory As String = ""
-        Dim cellwidth As String = "10"
         Dim currentfoldername As String = ""
         Dim strstart As String
         Dim drFound() As DataRow
         Dim objFTP As clsFTP
 
         Dim iRow As Integer
-        Dim iRec As Integer
         Dim iCell As Integer
         Dim iTmp As Integer
 
         Dim strQuery As String
-        Dim strFolder As String
-        Dim strMetadescription As String
-        Dim strPageExtract As String
-        Dim strPagetitle As String
-        Dim iSite_ID As Integer
         Dim iStart As Integer
-        Dim strURL As String
         Dim strAtoZ As String
 
         ' The array has 27 entries: a to z, then "nos". "nos" must stay last, because the page
@@ -293,15 +283,11 @@ Public Class clsHTMLSiteMap
         Dim alphabet() As String = New String(26) {"a", "b", "c", "d", "e", "f", "g", "h", "i", "j", "k", "l", "m", "n", "o", "p", _
                                 "q", "r", "s", "t", "u", "v", "w", "x", "y", "z", "nos"}
 
-        strFolder = ""
-        Dim o As New clsCreateFile
+        Dim objCreateFile As New clsCreateFile
         Dim dt As DataTable = Nothing
 
         Dim strAtoZHeader As String = ""
 
-        Dim headeratozCellWidth As String
-        Dim headertableCellPadding As String
-        Dim headertableCellSpacing As String
         objFTP = New clsFTP
 
         If Globals.loggingState = "true" Then
@@ -313,8 +299,8 @@ Public Class clsHTMLSiteMap
         For iCell = 0 To alphabet.Length - 1
             ' Old a-z and "nos" pages are removed first, so a letter with no rows in this run keeps
             ' no page from an earlier run.
-            strAtoZ = o.addLetterToFileName(m_strHTMLSiteMapFilename, alphabet(iCell))
-            o.deleteFile(strAtoZ)
+            strAtoZ = objCreateFile.addLetterToFileName(m_strHTMLSiteMapFilename, alphabet(iCell))
+            objCreateFile.deleteFile(strAtoZ)
         Next
 
         ' create page header
@@ -384,18 +370,12 @@ Public Class clsHTMLSiteMap
                         Dim row As DataRow = dt.NewRow
                         ' Each matched row is copied into dt. A NULL description, extract or folder
                         ' is copied as an empty string.
-                        iSite_ID = CType(dr.Item("site_id"), Integer)
-                        row("site_id") = iSite_ID
-                        strURL = CType(dr.Item("url"), String)
-                        row("url") = strURL
-                        strPagetitle = CType(dr.Item("pagetitle"), String)
-                        row("pagetitle") = strPagetitle
-                        strMetadescription = dr.Item("metadescription").ToString
-                        row("metadescription") = strMetadescription
-                        strPageExtract = dr.Item("pageextract").ToString
-                        row("pageextract") = strPageExtract
-                        strFolder = dr.Item("folder").ToString
-                        row("folder") = strFolder
+                        row("site_id") = CType(dr.Item("site_id"), Integer)
+                        row("url") = CType(dr.Item("url"), String)
+                        row("pagetitle") = CType(dr.Item("pagetitle"), String)
+                        row("metadescription") = dr.Item("metadescription").ToString
+                        row("pageextract") = dr.Item("pageextract").ToString
+                        row("folder") = dr.Item("folder").ToString
 
                         dt.Rows.Add(row)
                     Next
@@ -406,7 +386,7 @@ Public Class clsHTMLSiteMap
                         ' header and rows are appended. It then registers the file name so
                         ' FTPHTMLSiteMap will upload it. If either step throws, the cursor is
                         ' reset and writing still goes on through AddText.
-                        strAtoZ = o.addLetterToFileName(m_strHTMLSiteMapFilename, alphabet(iCell))
+                        strAtoZ = objCreateFile.addLetterToFileName(m_strHTMLSiteMapFilename, alphabet(iCell))
                         Dim swDelete As New StreamWriter(strAtoZ, False)
                         swDelete.Close()
                         objFTP.SaveHTMLFilesToTable(siteToBeMapped, strAtoZ)
@@ -499,7 +479,7 @@ Public Class clsHTMLSiteMap
                     AddText(strsitemap, strAtoZ)
                     strsitemap = ""
 
-                    For iRow = 0 To CType(dt.Rows.Count - 1, Integer)
+                    For iRow = 0 To dt.Rows.Count - 1
                         If displaycategories Then
                             strCacheFolder = dt.Rows(iRow)("folder").ToString
                             ' A blank folder is shown under GroupNameForUnnamedGroups. The
@@ -788,7 +768,6 @@ Public Class clsHTMLSiteMap
 
         Dim strsitemap As String = ""
         Dim firsttimethrough As Boolean = True
-        Dim mystr As String = ""
         Dim strCategory As String = ""
         Dim cellwidth As String = "10"
         Dim currentfoldername As String = ""
@@ -800,31 +779,20 @@ Public Class clsHTMLSiteMap
         Dim iRec As Integer
         Dim iCell As Integer
         Dim iTmp As Integer
-        Dim iCol As Integer
 
         Dim strQuery As String
-        Dim strFolder As String
-        Dim strMetadescription As String
-        Dim strPageExtract As String
-        Dim strPagetitle As String
-        Dim iSite_ID As Integer
         Dim iStart As Integer
-        Dim strURL As String
         Dim strAtoZ As String
 
         ' The array has 27 entries, a to z then "nos"; the last entry is the catch-all page.
         Dim alphabet() As String = New String(26) {"a", "b", "c", "d", "e", "f", "g", "h", "i", "j", "k", "l", "m", "n", "o", "p", _
                                 "q", "r", "s", "t", "u", "v", "w", "x", "y", "z", "nos"}
 
-        strFolder = ""
-        Dim o As New clsCreateFile
+        Dim objCreateFile As New clsCreateFile
         Dim dt As DataTable = Nothing
 
         Dim strAtoZHeader As String = ""
 
-        Dim headeratozCellWidth As String
-        Dim headertableCellPadding As String
-        Dim headertableCellSpacing As String
         objFTP = New clsFTP
 
         If Globals.loggingState = "true" Then
@@ -835,8 +803,8 @@ Public Class clsHTMLSiteMap
         ' delete the existing a to z files
         For iCell = 0 To alphabet.Length - 1
             ' As in CreateFile3, a to z and "nos" are all deleted here.
-            strAtoZ = o.addLetterToFileName(m_strHTMLSiteMapFilename, alphabet(iCell))
-            o.deleteFile(strAtoZ)
+            strAtoZ = objCreateFile.addLetterToFileName(m_strHTMLSiteMapFilename, alphabet(iCell))
+            objCreateFile.deleteFile(strAtoZ)
         Next
 
         ' create page header
@@ -888,18 +856,12 @@ Public Class clsHTMLSiteMap
 
                         Dim row As DataRow = dt.NewRow
                         ' A NULL description, extract or folder is copied as an empty string.
-                        iSite_ID = CType(dr.Item("site_id"), Integer)
-                        row("site_id") = iSite_ID
-                        strURL = CType(dr.Item("url"), String)
-                        row("url") = strURL
-                        strPagetitle = CType(dr.Item("pagetitle"), String)
-                        row("pagetitle") = strPagetitle
-                        strMetadescription = dr.Item("metadescription").ToString
-                        row("metadescription") = strMetadescription
-                        strPageExtract = dr.Item("pageextract").ToString
-                        row("pageextract") = strPageExtract
-                        strFolder = dr.Item("folder").ToString
-                        row("folder") = strFolder
+                        row("site_id") = CType(dr.Item("site_id"), Integer)
+                        row("url") = CType(dr.Item("url"), String)
+                        row("pagetitle") = CType(dr.Item("pagetitle"), String)
+                        row("metadescription") = dr.Item("metadescription").ToString
+                        row("pageextract") = dr.Item("pageextract").ToString
+                        row("folder") = dr.Item("folder").ToString
 
                         dt.Rows.Add(row)
                     Next
@@ -909,7 +871,7 @@ Public Class clsHTMLSiteMap
                         ' The letter page is truncated and registered for upload as in
                         ' CreateFile3. A failure resets the cursor and the rows are still
                         ' appended.
-                        strAtoZ = o.addLetterToFileName(m_strHTMLSiteMapFilename, alphabet(iCell))
+                        strAtoZ = objCreateFile.addLetterToFileName(m_strHTMLSiteMapFilename, alphabet(iCell))
                         Dim swDelete As New StreamWriter(strAtoZ, False)
                         swDelete.Close()
                         objFTP.SaveHTMLFilesToTable(siteToBeMapped, strAtoZ)
@@ -991,7 +953,7 @@ Public Class clsHTMLSiteMap
                     AddText(strsitemap, strAtoZ)
                     strsitemap = ""
 
-                    For iRow = 0 To CType(dt.Rows.Count - 1, Integer)
+                    For iRow = 0 To dt.Rows.Count - 1
                         strCategory = dt.Rows(iRow)("folder").ToString
                         If strCategory = "" Then strCategory = formatother.GroupNameForUnnamedGroups
 
@@ -1035,12 +997,11 @@ Public Class clsHTMLSiteMap
 
 
                         ' url & pagetitle & pageextract
-                        iCol = iRow
                         currentfoldername = strCategory
 
                         ' Grouping works as in CreateFile1, but only over this letter's rows. Rows
                         ' of one folder must be adjacent in dt to share one category cell.
-                        For iRec = iCol To CType(dt.Rows.Count - 1, Integer)
+                        For iRec = iRow To dt.Rows.Count - 1
 
                             strCategory = dt.Rows(iRec)("folder").ToString
                             If strCategory = "" Then strCategory = formatother.GroupNameForUnnamedGroups
@@ -1257,9 +1218,7 @@ Public Class clsHTMLSiteMap
         Dim objFTP As New clsFTP
         Dim iRow As Integer
         Dim iRec As Integer
-        Dim iCell As Integer
         Dim iTmp As Integer
-        Dim iCol As Integer
 
         If Globals.loggingState = "true" Then
             Dim log As New clsLogTable
@@ -1336,7 +1295,7 @@ Public Class clsHTMLSiteMap
             mystr = ""
 
             ' The loop reads map directly, because every row goes into this one file.
-            For iRow = 0 To CType(map.Rows.Count - 1, Integer)
+            For iRow = 0 To map.Rows.Count - 1
 
                 strCategory = map.Rows(iRow)("folder").ToString
 
@@ -1378,14 +1337,13 @@ Public Class clsHTMLSiteMap
 
 
                 ' url & pagetitle & pageextract
-                iCol = iRow
                 currentfoldername = strCategory
 
                 ' This loop gathers the current row and every following row with the same folder
                 ' into one cell. It stops at the first row with a different folder. Grouping
                 ' therefore depends on rows with equal folder names being adjacent in map. A
                 ' folder split into two runs gets two category rows.
-                For iRec = iCol To CType(map.Rows.Count - 1, Integer)
+                For iRec = iRow To map.Rows.Count - 1
 
                     strCategory = map.Rows(iRec)("folder").ToString
                     If strCategory = "" Then strCategory = Me.formatother.GroupNameForUnnamedGroups
@@ -1589,7 +1547,6 @@ Public Class clsHTMLSiteMap
         Dim objFTP As New clsFTP
         Dim iRow As Integer
         Dim iRec As Integer
-        Dim iCol As Integer
 
         Dim mystr As String = ""
         Dim strCategory As String = ""
@@ -1630,7 +1587,7 @@ Public Class clsHTMLSiteMap
             End If
 
 
-            For iRow = 0 To CType(map.Rows.Count - 1, Integer)
+            For iRow = 0 To map.Rows.Count - 1
 
                 strCategory = map.Rows(iRow)("folder").ToString
 
@@ -1648,9 +1605,7 @@ Public Class clsHTMLSiteMap
 
 
                 ' url & pagetitle & pageextract
-                iCol = iRow
-
-                For iRec = iCol To CType(map.Rows.Count - 1, Integer)
+                For iRec = iRow To map.Rows.Count - 1
 
                     If map.Rows(iRec)("pagetitle").ToString <> "" Then
                         If format.title And format.titleLink Then
@@ -1806,7 +1761,7 @@ Public Class clsHTMLSiteMap
             AddText(mystr, Me.m_strHTMLSiteMapFilename)
             mystr = ""
 
-            For iRow = 0 To CType(map.Rows.Count - 1, Integer)
+            For iRow = 0 To map.Rows.Count - 1
 
                 ' folder row
                 If displayCategories Then
@@ -2201,7 +2156,6 @@ Public Class clsHTMLSiteMap
                     sw.WriteLine(gen_sitemap)
                     sw.Close()
                 Catch ex As Exception
-                    Dim msg As String = ex.Message
                 End Try
             End If
         End If
@@ -2260,25 +2214,20 @@ Public Class clsHTMLSiteMap
         Dim sFilename As String
         Dim drFound() As DataRow
         Dim i As Integer
-        Dim strQuery As String
         Dim strstart As String
         ' This array holds only the 26 letters; "nos" is handled separately after the loop.
         Dim alphabet() As String = New String(25) {"a", "b", "c", "d", "e", "f", "g", "h", "i", "j", "k", "l", "m", "n", "o", "p", _
                                     "q", "r", "s", "t", "u", "v", "w", "x", "y", "z"}
-        Dim dt As DataTable = Nothing
         Dim strAtoZHeader As String = ""
-        Dim dtAtoZMultiLink As DataTable = Nothing
-        Dim strAtoZMultiLinkHeader As String
-        Dim strAtoZMultiLinkHeaderFilename As String
 
 
         strAtoZHeader = ""
-        Dim o As New clsCreateFile
+        Dim objCreateFile As New clsCreateFile
 
         For i = 0 To alphabet.Length - 1
             ' This is the same naming call the page writers use, so the href matches the file they
             ' create, relative to the base name.
-            sFilename = o.addLetterToFileName(SiteMapFilename, alphabet(i))
+            sFilename = objCreateFile.addLetterToFileName(SiteMapFilename, alphabet(i))
 
             If displaycategories Then
                 strQueryMap = "folder LIKE '" & alphabet(i) & "%'"
@@ -2315,7 +2264,7 @@ Public Class clsHTMLSiteMap
 
         ' "nos" is the page behind the "#" entry, matching the last alphabet entry in the page
         ' writers.
-        sFilename = o.addLetterToFileName(SiteMapFilename, "nos")
+        sFilename = objCreateFile.addLetterToFileName(SiteMapFilename, "nos")
 
         drFound = map.Select(strQueryMap)
 

@@ -98,45 +98,44 @@ Public Class clsOtherFormating
 
         m_intSite_id = site_id
 
-        Dim m_dtLocalTable As DataTable
+        Dim dtLocalTable As DataTable
         Dim strError As String
         Dim strSql As String = ""
 
-        m_dtLocalTable = New DataTable
         strError = ""
 
         strSql = " SELECT metatagmap, blanklinesbetweenlinks, blanklinesbetweengroups, start_of_extract, length_of_extract, includew3cdeclaration, w3cdoctypedeclaration, groupnameforunnamedgroup, tableborderwidth, tablecellspacing, tablecellpadding, displayellipsis "
         strSql = strSql & " FROM tbldefinesite WHERE recid = " & m_intSite_id
-        m_dtLocalTable = dbHelper.DataTable(strSql)
+        dtLocalTable = dbHelper.DataTable(strSql)
         strError = dbHelper.errorMessage
 
-        If strError = "" AndAlso m_dtLocalTable.Rows.Count > 0 Then
+        If strError = "" AndAlso dtLocalTable.Rows.Count > 0 Then
             'Map to local variables
-            If IsDBNull(m_dtLocalTable.Rows(0)("metatagmap")) Then
+            If IsDBNull(dtLocalTable.Rows(0)("metatagmap")) Then
                 m_strMetaTagDescription = ""
             Else
-                m_strMetaTagDescription = CStr(m_dtLocalTable.Rows(0)("metatagmap"))
+                m_strMetaTagDescription = CStr(dtLocalTable.Rows(0)("metatagmap"))
             End If
-            m_intBlankLinesBetweenLinks = CInt(m_dtLocalTable.Rows(0)("blanklinesbetweenlinks"))
-            m_intBlankLinesBetweenGroups = CInt(m_dtLocalTable.Rows(0)("blanklinesbetweengroups"))
-            m_intContentSampleLength = CInt(m_dtLocalTable.Rows(0)("length_of_extract"))
-            m_intContentSampleStart = CInt(m_dtLocalTable.Rows(0)("start_of_extract"))
+            m_intBlankLinesBetweenLinks = CInt(dtLocalTable.Rows(0)("blanklinesbetweenlinks"))
+            m_intBlankLinesBetweenGroups = CInt(dtLocalTable.Rows(0)("blanklinesbetweengroups"))
+            m_intContentSampleLength = CInt(dtLocalTable.Rows(0)("length_of_extract"))
+            m_intContentSampleStart = CInt(dtLocalTable.Rows(0)("start_of_extract"))
             ' CBool turns any nonzero stored value into True.
-            m_bolIncludeWC3Declaration = CBool(m_dtLocalTable.Rows(0)("includew3cdeclaration"))
-            If IsDBNull(m_dtLocalTable.Rows(0)("w3cdoctypedeclaration")) Then
+            m_bolIncludeWC3Declaration = CBool(dtLocalTable.Rows(0)("includew3cdeclaration"))
+            If IsDBNull(dtLocalTable.Rows(0)("w3cdoctypedeclaration")) Then
                 m_strWC3DocTypeDeclaration = ""
             Else
-                m_strWC3DocTypeDeclaration = CStr(m_dtLocalTable.Rows(0)("w3cdoctypedeclaration"))
+                m_strWC3DocTypeDeclaration = CStr(dtLocalTable.Rows(0)("w3cdoctypedeclaration"))
             End If
-            If IsDBNull(m_dtLocalTable.Rows(0)("groupnameforunnamedgroup")) Then
+            If IsDBNull(dtLocalTable.Rows(0)("groupnameforunnamedgroup")) Then
                 m_strGroupNameForUnnamedGroups = ""
             Else
-                m_strGroupNameForUnnamedGroups = CStr(m_dtLocalTable.Rows(0)("groupnameforunnamedgroup"))
+                m_strGroupNameForUnnamedGroups = CStr(dtLocalTable.Rows(0)("groupnameforunnamedgroup"))
             End If
-            m_intTableBorderWidth = CInt(m_dtLocalTable.Rows(0)("tableborderwidth"))
-            m_intTableCellPadding = CInt(m_dtLocalTable.Rows(0)("tablecellpadding"))
-            m_intTableCellSpacing = CInt(m_dtLocalTable.Rows(0)("tablecellspacing"))
-            m_bolDisplayEllipsis = CBool(m_dtLocalTable.Rows(0)("displayellipsis"))
+            m_intTableBorderWidth = CInt(dtLocalTable.Rows(0)("tableborderwidth"))
+            m_intTableCellPadding = CInt(dtLocalTable.Rows(0)("tablecellpadding"))
+            m_intTableCellSpacing = CInt(dtLocalTable.Rows(0)("tablecellspacing"))
+            m_bolDisplayEllipsis = CBool(dtLocalTable.Rows(0)("displayellipsis"))
 
         Else        ' Else some error
             If loggingState = "true" Then

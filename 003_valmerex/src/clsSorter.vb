@@ -27,11 +27,10 @@ Public Class clsSorter
     Public Function GetData(ByVal displayCategories As Boolean, ByVal sortCategories As String, ByVal sortLinks As String) As DataTable
 
         Dim intNumberOfCatsFound As Integer
-        Dim m_dtLocalTable As DataTable
+        Dim dtLocalTable As DataTable
         Dim strError As String
-        Dim m_strSql As String = ""
+        Dim strSql As String = ""
         Dim strQueryName As String = ""
-        m_dtLocalTable = New DataTable
 
         If Not displayCategories Then
             Select Case sortLinks
@@ -61,12 +60,12 @@ Public Class clsSorter
 
         ' The table name is always one of the fixed query names above, and the site id is an
         ' Integer.
-        m_strSql = "SELECT * FROM " & strQueryName & " WHERE site_id = " & m_intSite_id
-        m_dtLocalTable = dbHelper.DataTable(m_strSql)
+        strSql = "SELECT * FROM " & strQueryName & " WHERE site_id = " & m_intSite_id
+        dtLocalTable = dbHelper.DataTable(strSql)
         strError = dbHelper.errorMessage
 
         If strError = "" Then
-            intNumberOfCatsFound = m_dtLocalTable.Rows.Count
+            intNumberOfCatsFound = dtLocalTable.Rows.Count
         Else
             If loggingState = "true" Then
                 Dim objLogTable As New clsLogTable
@@ -78,7 +77,7 @@ Public Class clsSorter
             Cursor.Current = Cursors.Default
         End If
 
-        Return (m_dtLocalTable)
+        Return (dtLocalTable)
     End Function
 
 #End Region

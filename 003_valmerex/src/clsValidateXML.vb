@@ -36,13 +36,12 @@ Public Class clsValidateXML
 
         End Try
 
-        Dim reader1 = XmlReader.Create(XMLFileName, settings)
+        Dim reader = XmlReader.Create(XMLFileName, settings)
 
-        Dim reader As XmlTextReader = New XmlTextReader(XMLFileName)
         Try
 
             ' Reading to the end is what raises any error; the content itself is not used.
-            While reader1.Read
+            While reader.Read
 
             End While
 
@@ -51,7 +50,6 @@ Public Class clsValidateXML
         Catch ex As XmlSchemaException
             err_message = "Validation error : " & ex.Message & "LineNumber = " & ex.LineNumber.ToString & " LinePosition = " & ex.LinePosition.ToString
         Finally
-            reader1.Close()
             reader.Close()
         End Try
 

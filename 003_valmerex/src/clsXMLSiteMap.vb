@@ -37,13 +37,12 @@ Public Class clsXMLSiteMap
 
         Dim bolNotifySearchEngines As Boolean
         Dim bolGzip, bolPassive As Boolean
-        Dim m_dtLocalTable As DataTable
+        Dim dtLocalTable As DataTable
         Dim objFTP As New clsFTP
-        m_dtLocalTable = New DataTable
         Dim intCount As Integer
-        Dim objSiteTable As New DataTable
-        Dim lngPriority As Single
-        Dim strDate, strChangefreq As String
+        Dim objSiteTable As DataTable
+        Dim sngPriority As Single
+        Dim strFileLastMod, strChangefreq As String
         Dim strError As String = ""
         Dim strSql As String
         m_intSite_id = site_id
@@ -56,7 +55,7 @@ Public Class clsXMLSiteMap
         strError = dbHelper.errorMessage
 
         If strError = "" Then
-            Dim strName, strCrawlToURL, strOutputFolder, strSiteMapFilename, strPassword, strHost, strPort, strPath, strPublishDate As String
+            Dim strName, strXMLFilename, strOutputFolder, strSiteMapFilename, strPassword, strHost, strPort, strPath, strPublishDate As String
             Dim intFTPSiteMap As Integer
             Dim strFTPerror As String
 
@@ -121,12 +120,12 @@ Public Class clsXMLSiteMap
                 End If
             End If
             If IsDBNull(objSiteTable.Rows(0)("filelastmod")) Then
-                strDate = "None"
+                strFileLastMod = "None"
             Else
                 If objSiteTable.Rows(0)("filelastmod").ToString = "" Then
-                    strDate = "None"
+                    strFileLastMod = "None"
                 Else
-                    strDate = objSiteTable.Rows(0)("filelastmod").ToString
+                    strFileLastMod = objSiteTable.Rows(0)("filelastmod").ToString
                 End If
             End If
             If IsDBNull(objSiteTable.Rows(0)("datelastmod")) Then
@@ -136,9 +135,9 @@ Public Class clsXMLSiteMap
             End If
             ' A NULL priority defaults to 0.8.
             If IsDBNull(objSiteTable.Rows(0)("priority")) Then
-                lngPriority = 0.8F
+                sngPriority = 0.8F
             Else
-                lngPriority = CSng(objSiteTable.Rows(0)("priority"))
+                sngPriority = CSng(objSiteTable.Rows(0)("priority"))
             End If
             If IsDBNull(objSiteTable.Rows(0)("ftpsitemap")) Then
                 intFTPSiteMap = 0
@@ -173,9 +172,9 @@ Public Class clsXMLSiteMap
                                                                                 strSiteMapFilename, _
                                                                                 m_strConnect, _
                                                                                 strChangefreq, _
-                                                                                strDate, _
+                                                                                strFileLastMod, _
                                                                                 strPublishDate, _
-                                                                                lngPriority, _
+                                                                                sngPriority, _
                                                                                 bolGzip)
 
             ' This must run before the messages below are read and before the size check, because
@@ -197,12 +196,12 @@ Public Class clsXMLSiteMap
 
             If intFTPSiteMap = 1 And objXMLIndexeCreator.SaveXMLError = "" Then
 
-                Dim tmpBool As Boolean = True
+                Dim bolWithinLimits As Boolean = True
                 ' Both checks look only at the main sitemap file. The upload runs only if both
                 ' pass, and each failure is logged on its own.
                 Dim objSizeCheck As New clsCheckFile(strOutputFolder & "\" & strSiteMapFilename)
                 If Not objSizeCheck.isFileSize Then
-                    tmpBool = False
+                    bolWithinLimits = False
                     If loggingState = "true" Then
                         Dim objLogTable As New clsLogTable
                         objLogTable.AddToTable("Error - File size is more than 10Mbytes, FTP aborted ", strOutputFolder & "\" & strSiteMapFilename)
@@ -211,7 +210,7 @@ Public Class clsXMLSiteMap
                     End If
                 End If
                 If Not objSizeCheck.isNoOfLines Then
-                    tmpBool = False
+                    bolWithinLimits = False
                     If loggingState = "true" Then
                         Dim objLogTable As New clsLogTable
                         objLogTable.AddToTable("Error - Number of lines is more than 50,000, FTP aborted", strOutputFolder & "\" & strSiteMapFilename)
@@ -219,15 +218,15 @@ Public Class clsXMLSiteMap
                         objLogger.AddText("Error - Number of lines is more than 50,000, FTP aborted " & strOutputFolder & "\" & strSiteMapFilename & ControlChars.NewLine, CurDir() & "\error_" & m_intSite_id & ".txt")
                     End If
                 End If
-                If tmpBool Then
+                If bolWithinLimits Then
 
                     '------------------------------------------------------------------------------------
                     strSql = " SELECT filename FROM tblfilenamesxml WHERE site_id = " & m_intSite_id
                     ' Uploads every filename recorded for this site in tblfilenamesxml, one at a
                     ' time.
-                    m_dtLocalTable = dbHelper.DataTable(strSql)
-                    If m_dtLocalTable.Rows.Count > 0 Then
-                        For intCount = 0 To (m_dtLocalTable.Rows.Count - 1)
+                    dtLocalTable = dbHelper.DataTable(strSql)
+                    If dtLocalTable.Rows.Count > 0 Then
+                        For intCount = 0 To (dtLocalTable.Rows.Count - 1)
                             ' Set up the FTP connection, including passive mode
                             objFTP.ftpHost = strHost
                             objFTP.ftpPort = strPort
@@ -241,35 +240,35 @@ Public Class clsXMLSiteMap
 
                             'The following code sorts a small but annoying
                             'bug where a blank file name causes havic
-                            If IsDBNull(m_dtLocalTable.Rows(intCount)("filename")) Then
-                                strCrawlToURL = ""
+                            If IsDBNull(dtLocalTable.Rows(intCount)("filename")) Then
+                                strXMLFilename = ""
                             Else
-                                strCrawlToURL = m_dtLocalTable.Rows(intCount)("filename").ToString
+                                strXMLFilename = dtLocalTable.Rows(intCount)("filename").ToString
                             End If
                             ' A NULL or blank filename is reported as an upload error and skipped
                             ' instead of being passed to UploadFile.
-                            If strCrawlToURL = "" Then
+                            If strXMLFilename = "" Then
                                 strFTPerror = "no local filename found"
                             Else
-                                objFTP.FullLocalFilename = strCrawlToURL
+                                objFTP.FullLocalFilename = strXMLFilename
 
                                 strFTPerror = objFTP.UploadFile()
                             End If
                             If strFTPerror = "" Then
-                                RaiseEvent DisplayURL("Site map uploaded with no errors : " & strCrawlToURL, True)
+                                RaiseEvent DisplayURL("Site map uploaded with no errors : " & strXMLFilename, True)
                                 If loggingState = "true" Then
                                     Dim objLogTable As New clsLogTable
-                                    objLogTable.AddToTable("Site map uploaded with no errors ", strCrawlToURL)
+                                    objLogTable.AddToTable("Site map uploaded with no errors ", strXMLFilename)
                                 End If
                                 ' The last-FTP time is updated after each file that succeeds, so a
                                 ' partly failed batch still records it.
                                 Dim objDefineSite As New clsDefineSite
                                 objDefineSite.UpdateLastFTP(m_intSite_id)
                             Else
-                                RaiseEvent DisplayURL("Error - Site map upload : " & strFTPerror & " " & strCrawlToURL, False)
+                                RaiseEvent DisplayURL("Error - Site map upload : " & strFTPerror & " " & strXMLFilename, False)
                                 If loggingState = "true" Then
                                     Dim objLogTable As New clsLogTable
-                                    objLogTable.AddToTable("Error - Site map upload", strFTPerror & " " & strCrawlToURL)
+                                    objLogTable.AddToTable("Error - Site map upload", strFTPerror & " " & strXMLFilename)
                                 End If
                             End If
                         Next

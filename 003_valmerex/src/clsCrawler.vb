@@ -203,12 +203,9 @@ Public Class clsCrawler
 
     ' retrieves a page and searches links from it
     Private Sub SearchPages(ByVal pageURL As String, ByVal fromURL As String, ByVal strMetaName As String, ByVal intSite_Id As Integer)
-        Dim strPage As String
         Dim strDocumentType As String
         Dim bolExclude As Boolean
         Dim strFileExclude As String
-        Dim strErrorMessage As String
-        Dim raise_error As Boolean = False
 
         ' delay for next page
         If m_intCrawlInterval > 0 Then System.Threading.Thread.Sleep(m_intCrawlInterval)
@@ -383,21 +380,17 @@ Public Class clsCrawler
         Dim leaveNow As Boolean = False
         getLinks = emptylist
         If bolError = False Then
-            Dim bolThisFolder As Boolean
+            Dim bolExcludedExtension As Boolean
             Dim i, intLinksCount As Integer
-            Dim strThisLink, strCheck As String
+            Dim strThisLink As String
             Dim objReg As Regex
             Dim pages As MatchCollection
-            Dim strLinks() As String ' array of all links
             Dim strPageURLs As String ' string with links page, seperated by a pipe
             Dim strCurrentLink As String
-            Dim strPageURL As String
             Dim strArrPageURLs() As String
-            Dim strArrPageURLs2 As String
+            Dim strCheckedLinks As String
             Dim strThisFile As String
-            Dim strFileExclude As String
             Dim bolDirExclude As Boolean
-            Dim match As Match
 
             strPageURLs = ""
             strThisLink = ""
@@ -441,17 +434,17 @@ Public Class clsCrawler
             If leaveNow = False Then
                 ' split all links by the pipe
                 strArrPageURLs = Split(Trim(strPageURLs), "|")
-                strArrPageURLs2 = "" ' array to hold the checked links
+                strCheckedLinks = "" ' the checked links, separated by a pipe
                 strCurrentLink = ""
                 For i = 0 To UBound(strArrPageURLs) ' chgange
                     strCurrentLink = strArrPageURLs.GetValue(i).ToString
                     If strCurrentLink <> "" Then
-                        bolThisFolder = False
+                        bolExcludedExtension = False
                         'check on different base root
                         'check on different exension file
                         'When add the exclude sub folder  is empty
                         If InStr(strCurrentLink, m_strSiteBaseRoot) = 0 Then
-                            bolThisFolder = False
+                            bolExcludedExtension = False
                         Else
                             For Each strThisFile In m_strArrExcludeFileExt  ' make sure the thislink not in exclude file extensions, e.g. not .aspx .kml .xls
                                 ' Extensions match anywhere in the link, not only at the end, so
@@ -459,13 +452,13 @@ Public Class clsCrawler
                                 ' the single entry ".", which is no extension.
                                 If Trim(strThisFile) <> "." AndAlso InStr(strCurrentLink, Trim(strThisFile)) > 0 Then
                                     'If does have .asp for example, then we're not interested
-                                    bolThisFolder = True
+                                    bolExcludedExtension = True
                                 End If
                             Next
                         End If
-                        If bolThisFolder = False Then
+                        If bolExcludedExtension = False Then
                             'check if already added to db in this session and if contained within a completedLinks
-                            If InStr(strArrPageURLs2 & "|", "|" & strCurrentLink & "|") = 0 And strCurrentLink <> pageURL And InStr(strCurrentLink, m_strSiteBaseRoot) <> 0 And InStr(strCurrentLink, "javascript:") = 0 And isInCompleted(m_strCompleteLinks, strCurrentLink, m_bolCaseSensitive) = False Then
+                            If InStr(strCheckedLinks & "|", "|" & strCurrentLink & "|") = 0 And strCurrentLink <> pageURL And InStr(strCurrentLink, m_strSiteBaseRoot) <> 0 And InStr(strCurrentLink, "javascript:") = 0 And isInCompleted(m_strCompleteLinks, strCurrentLink, m_bolCaseSensitive) = False Then
 
                                 ' directories to exclude so get them out
                                 bolDirExclude = False
@@ -491,7 +484,7 @@ Public Class clsCrawler
                                     ' into a space. The decoded form is the one stored and
                                     ' returned.
                                     strCurrentLink = Web.HttpUtility.UrlDecode(strCurrentLink)
-                                    strArrPageURLs2 = strArrPageURLs2 & "|" & strCurrentLink
+                                    strCheckedLinks = strCheckedLinks & "|" & strCurrentLink
                                     ' add to list of links which have all been discovered on this page
                                     m_strCompleteLinks = m_strCompleteLinks & "|" & strCurrentLink
                                 End If
@@ -501,8 +494,8 @@ Public Class clsCrawler
                     End If ' End if not ""
                 Next i
                 ', replace 'T the array with the string of good links (i.e. not .aspx etc)
-                If strArrPageURLs2 <> "" Then
-                    If Mid(strArrPageURLs2, 1, 1) = "|" Then strArrPageURLs2 = Mid(strArrPageURLs2, 2)
+                If strCheckedLinks <> "" Then
+                    If Mid(strCheckedLinks, 1, 1) = "|" Then strCheckedLinks = Mid(strCheckedLinks, 2)
                 End If
                 ' Only a leading pipe is removed. m_strCompleteLinks grows for the whole crawl, so
                 ' each isInCompleted search scans every link accepted so far.
@@ -510,8 +503,8 @@ Public Class clsCrawler
                     If Mid(m_strCompleteLinks, 1, 1) = "|" Then m_strCompleteLinks = Mid(m_strCompleteLinks, 2)
 
                 End If
-                If strArrPageURLs2 <> "" Then
-                    getLinks = Split(Trim(strArrPageURLs2), "|")
+                If strCheckedLinks <> "" Then
+                    getLinks = Split(Trim(strCheckedLinks), "|")
                 Else
                     getLinks = emptylist
                 End If
@@ -602,19 +595,19 @@ Public Class clsCrawler
         Dim strPattern As String = "\.\."
         Dim i As Integer
 
-        Dim strCounterCount As Integer
+        Dim intCounterCount As Integer
         Dim pages As MatchCollection
         Dim strLink As String = ""
 
         Dim objReg As New Regex(strPattern)
         pages = objReg.Matches(ref)
 
-        strCounterCount = pages.Count
+        intCounterCount = pages.Count
         ' More than two ".." go through the segment method, once per occurrence. One or two use
         ' the regex method.
-        If strCounterCount > 2 Then
+        If intCounterCount > 2 Then
             strLink = ref
-            For i = 1 To strCounterCount
+            For i = 1 To intCounterCount
                 strLink = RemoveOneSetOfDots(strLink)
             Next
         Else

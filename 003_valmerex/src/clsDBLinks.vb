@@ -54,7 +54,7 @@ Public Class clsLinks
         tblNumbers = dbHelper.DataTable(strSQL)
         strError = dbHelper.errorMessage
         If strError = "" Then
-            intNumber = CInt(tblNumbers.Rows.Count)
+            intNumber = tblNumbers.Rows.Count
             If intNumber = 0 Then
                 'then this alias does not exist so create it
 
@@ -89,7 +89,7 @@ Public Class clsLinks
         tblFolders = dbHelper.DataTable(strSQL)
         strError = dbHelper.errorMessage
         If strError = "" Then
-            intNumbers = CInt(tblFolders.Rows.Count)
+            intNumbers = tblFolders.Rows.Count
             If intNumbers = 0 Then
                 ' Leaving when tblIndex has no folders, or cannot be read, means an empty or
                 ' failed crawl never clears the aliases.
@@ -116,7 +116,7 @@ Public Class clsLinks
         tblAlias = dbHelper.DataTable(strSQL)
         strError = dbHelper.errorMessage
         If strError = "" Then
-            intNumbersAlias = CInt(tblAlias.Rows.Count)
+            intNumbersAlias = tblAlias.Rows.Count
             If intNumbersAlias > 0 Then
                 For i = 0 To tblAlias.Rows.Count - 1
                     strFoldername = tblAlias.Rows(i)("folder").ToString()

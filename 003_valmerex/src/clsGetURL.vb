@@ -68,7 +68,7 @@ Public Class clsGetURL
                 ' extract content from file
                 clsOT.DownloadFile(url, UserAgent, ext, m_strWindows_UserName, m_strWindows_Password, m_strWindows_Domain, m_bolWindowsAuth)
 
-                If clsOT.errorMessage.ToString() = "" Then
+                If clsOT.errorMessage = "" Then
                     If (ext = ".doc") Or (ext = ".xls") Or (ext = ".rtf") Or (ext = ".pdf") Then
                         content = clsOT.FileContent()
                     End If
@@ -95,7 +95,7 @@ Public Class clsGetURL
                 ' extract content from file
                 clsOT.DownloadFile(url, UserAgent, ext, m_strWindows_UserName, m_strWindows_Password, m_strWindows_Domain, m_bolWindowsAuth)
 
-                If clsOT.errorMessage.ToString() = "" Then
+                If clsOT.errorMessage = "" Then
                     If (ext = ".doc") Or (ext = ".xls") Or (ext = ".rtf") Or (ext = ".pdf") Then
                         content = clsOT.FileContent()
                     End If
@@ -120,7 +120,7 @@ Public Class clsGetURL
                 ' extract content from file
                 clsOT.DownloadFile(url, UserAgent, ext, m_strWindows_UserName, m_strWindows_Password, m_strWindows_Domain, m_bolWindowsAuth)
 
-                If clsOT.errorMessage.ToString() = "" Then
+                If clsOT.errorMessage = "" Then
                     content = clsOT.FileContent()
                     ' PDF titles come from Title rather than FileTitle.
                     m_strTitle = Trim(clsOT.Title())
@@ -198,7 +198,7 @@ Public Class clsGetURL
         ' Get a stream to the HTML - with encoding checks 
 
         Dim retData As String = ""
-        Dim strStatusCode As String = ""
+        Dim strStatusDescription As String = ""
         Dim Response As HttpWebResponse = Nothing
         ' A failed request leaves no status from an earlier page of this instance.
         m_statusCode = CType(0, System.Net.HttpStatusCode)
@@ -221,10 +221,10 @@ Public Class clsGetURL
             Request.UserAgent = UserAgent
 
             ' GetResponse throws a WebException for 4xx and 5xx replies. Those reach the Catch,
-            ' leaving m_statusCode at 0 and strStatusCode as "".
+            ' leaving m_statusCode at 0 and strStatusDescription as "".
             Response = Request.GetResponse()
 
-            strStatusCode = Response.StatusDescription
+            strStatusDescription = Response.StatusDescription
             m_statusCode = Response.StatusCode
 
             ' Gets the stream associated with the response.
@@ -233,17 +233,17 @@ Public Class clsGetURL
             Dim charset As String = Response.CharacterSet
             Dim sContentEncoding As String = Response.ContentEncoding
 
-            Dim strLogErrorToText As String
+            Dim strCodePage As String
             ' The pg_CodePage setting picks the decoding. If it is missing or blank it compares
             ' equal to "", so 1252 is used. A non-numeric value throws, and the page returns "".
-            strLogErrorToText = System.Configuration.ConfigurationManager.AppSettings("pg_CodePage")
+            strCodePage = System.Configuration.ConfigurationManager.AppSettings("pg_CodePage")
 
             Dim intCodePage As Integer
 
-            If strLogErrorToText = "" Then
+            If strCodePage = "" Then
                 intCodePage = 1252
             Else
-                intCodePage = CType(strLogErrorToText, Integer)
+                intCodePage = CType(strCodePage, Integer)
             End If
 
 
@@ -274,8 +274,8 @@ Public Class clsGetURL
             ' LF, CR and tab each become a space, so CRLF turns into two spaces and the text is a
             ' single line.
             retData = Replace(sData.ToString(), vbLf, " ")
-            retData = Replace(retData, Chr(13), " ")
-            retData = Replace(retData, Chr(9), " ")
+            retData = Replace(retData, vbCr, " ")
+            retData = Replace(retData, vbTab, " ")
 
 
             ' End of code to determin the encoding test.
@@ -296,11 +296,11 @@ Public Class clsGetURL
                 If fromURL = "" Then
                     objLog.AddToTable("The requested URL could not be found or was malformed [clsGetURL, getPage]", url & " " & ex.Message)
                     Dim oLog As New clsLogToTextFile()
-                    oLog.AddText("The requested URL could not be found or was malformed [clsGetURL, getPage] " & url & " " & ex.Message & " " & strStatusCode & vbCrLf, CurDir() & "\" & "error_" & site_id & ".txt")
+                    oLog.AddText("The requested URL could not be found or was malformed [clsGetURL, getPage] " & url & " " & ex.Message & " " & strStatusDescription & vbCrLf, CurDir() & "\" & "error_" & site_id & ".txt")
                 Else
                     objLog.AddToTable("The requested URL could not be found or was malformed [clsGetURL, getPage]", url & " referenced from URL : " & fromURL & " " & ex.Message)
                     Dim oLog As New clsLogToTextFile()
-                    oLog.AddText("The requested URL could not be found or was malformed [clsGetURL, getPage] " & url & " referenced from URL : " & fromURL & " " & ex.Message & " " & strStatusCode & vbCrLf, CurDir() & "\" & "error_" & site_id & ".txt")
+                    oLog.AddText("The requested URL could not be found or was malformed [clsGetURL, getPage] " & url & " referenced from URL : " & fromURL & " " & ex.Message & " " & strStatusDescription & vbCrLf, CurDir() & "\" & "error_" & site_id & ".txt")
                 End If
 
             End If

@@ -72,10 +72,10 @@ Public Class clsRobots
             ' Errors are logged only when loggingState is the string "true", both to the table and
             ' to error_<site>.txt in the current directory.
             If loggingState = "true" Then
-                Dim o_determineLogging As New clsLogTable
-                o_determineLogging.AddToTable("Error in getting configuration [clsRobots, UserRobots]", strError)
-                Dim l As New clsLogToTextFile
-                l.AddText("Error in getting configuration [clsRobots, UserRobots] " & strError & vbCrLf, CurDir() & "\error_" & m_site & ".txt")
+                Dim o_log As New clsLogTable
+                o_log.AddToTable("Error in getting configuration [clsRobots, UserRobots]", strError)
+                Dim o_logfile As New clsLogToTextFile
+                o_logfile.AddText("Error in getting configuration [clsRobots, UserRobots] " & strError & vbCrLf, CurDir() & "\error_" & m_site & ".txt")
 
             End If
         End If
@@ -98,7 +98,7 @@ Public Class clsRobots
 
 
         ' Instantiate Win32Wininet to perform text extraction from URLs.
-        Dim w As clsGetURL = New clsGetURL(m_strWindows_Username, m_strWindows_Password, m_strWindows_Domain, m_bolWindowsAuth)
+        Dim objGetURL As clsGetURL = New clsGetURL(m_strWindows_Username, m_strWindows_Password, m_strWindows_Domain, m_bolWindowsAuth)
         ' Open robots.txt file and get the text to determine if we have
         ' to run or not for this User-Agent i.e. *
 
@@ -107,37 +107,28 @@ Public Class clsRobots
 
         Dim strError As String = ""
 
-        Dim str As String = ""
+        Dim strRobotsText As String = ""
 
         Dim lines() As String
 
-        Dim num As Integer
-
-        Dim robotsFound As Boolean
         Dim foundMatch As Boolean
 
 
         ' Grab robots.txt file
-        str = w.getPage(m_siteRoot + m_robotFileName, "", "site map crawler", m_site)
-        strError = w.ErrorMessage
+        strRobotsText = objGetURL.getPage(m_siteRoot + m_robotFileName, "", "site map crawler", m_site)
+        strError = objGetURL.ErrorMessage
         ' A fetch error is only reported; whatever text came back is still parsed.
         If strError <> "" Then
             RaiseEvent DisplayURL("Error : " & m_siteRoot & m_robotFileName & " " & strError, False)
         End If
-        If str <> "" Then
-            robotsFound = True
+        If strRobotsText <> "" Then
             ' getPage turns every line break into a space, so the text is cut again before each
             ' field name.
-            lines = System.Text.RegularExpressions.Regex.Split(str, "(?=\b(?:user-agent|disallow|allow|sitemap|crawl-delay)\s*:)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            num = lines.GetUpperBound(0)
+            lines = System.Text.RegularExpressions.Regex.Split(strRobotsText, "(?=\b(?:user-agent|disallow|allow|sitemap|crawl-delay)\s*:)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             For Each s As String In lines
 
                 ' Group detection skips blank lines and any line containing "#".
                 If s.Trim <> "" And s.IndexOf("#") = -1 Then
-                    Dim ifirst As Integer = s.ToLower.IndexOf("user-agent")
-
-                    Dim iseconcd As Integer = s.IndexOf("*")
-
                     ' foundMatch carries across lines: a user-agent line containing "*" opens the
                     ' group, and any other user-agent line closes it.
                     If s.ToLower.IndexOf("user-agent") >= 0 And s.IndexOf("*") >= 0 Then
@@ -161,8 +152,6 @@ Public Class clsRobots
                 End If
 
             Next s
-        Else
-            robotsFound = False
         End If
 
         ' Each entry was added with a leading comma, so only the first needs removing; "/a" and

@@ -10,7 +10,7 @@ Public Class clsWorkerCrawler : Inherits clsCrawlerWrapperBase
     Private m_intSite_id As Integer
     Private m_strConnect As String
 
-    Private WithEvents URL As New clsCrawler
+    Private WithEvents objCrawler As New clsCrawler
     Private WithEvents htmlSiteMap As New clsHTMLSiteMap
     Private WithEvents xmlSiteMap As New clsXMLSiteMap
 
@@ -54,7 +54,7 @@ Public Class clsWorkerCrawler : Inherits clsCrawlerWrapperBase
         ' Crawl variables
         Dim non_strRootSite As String = ""
         Dim non_intCrawlInterval As Integer
-        Dim non_strRootPage As String = "", non_strDirectories As String = "", non_strDoNotProcess As String = "", non_strDoNotOutput As String = "", non_strFilespath As String = "", non_strRobotsString As String = "", non_strExtensions As String = ""
+        Dim non_strRootPage As String = "", non_strDirectories As String = "", non_strDoNotProcess As String = "", non_strFilespath As String = "", non_strRobotsString As String = "", non_strExtensions As String = ""
         ' Crawl extract variables
         Dim non_intExtractStart As Integer
         Dim non_intExtractLength As Integer
@@ -154,11 +154,11 @@ Public Class clsWorkerCrawler : Inherits clsCrawlerWrapperBase
                     ' Read the error log
                     If strerror <> "" Then
                         If loggingState = "true" Then
-                            Dim o_determineLogging As New clsLogTable
-                            o_determineLogging.AddToTable("Error in updating tbldefinesite with outputfolder [clsWorkerCrawler, doTask]", strerror)
-                            Dim l As New clsLogToTextFile
+                            Dim o_log As New clsLogTable
+                            o_log.AddToTable("Error in updating tbldefinesite with outputfolder [clsWorkerCrawler, doTask]", strerror)
+                            Dim o_logfile As New clsLogToTextFile
                             ' With a site id of 0 this log goes to error_0.txt.
-                            l.AddText("Error in updating tbldefinesite with outputfolder [clsWorkerCrawler, doTask] " & strerror & vbCrLf, CurDir() & "\error_" & m_intSite_id & ".txt")
+                            o_logfile.AddText("Error in updating tbldefinesite with outputfolder [clsWorkerCrawler, doTask] " & strerror & vbCrLf, CurDir() & "\error_" & m_intSite_id & ".txt")
 
                         End If
                     End If
@@ -287,11 +287,11 @@ Public Class clsWorkerCrawler : Inherits clsCrawlerWrapperBase
 
 
                 ' The same clsCrawler instance serves every site, so it is reset before each one.
-                URL.CrawlReset()
+                objCrawler.CrawlReset()
 
 
                 ' Now crawl
-                URL.Crawl(non_strRootPage, non_strRootSite, non_strExtensions, non_strDirectories, non_strDoNotProcess, non_strRobotsString, non_intCrawlInterval, intUniqueID, non_intExtractStart, non_intExtractLength, non_strMetaTagMapping, non_bolCaseSensitive, non_strWindowsUsername, non_strWindowsPassword, non_strWindows_Domain, non_bolWindowsAuth, non_bolGoogleAnalytics)
+                objCrawler.Crawl(non_strRootPage, non_strRootSite, non_strExtensions, non_strDirectories, non_strDoNotProcess, non_strRobotsString, non_intCrawlInterval, intUniqueID, non_intExtractStart, non_intExtractLength, non_strMetaTagMapping, non_bolCaseSensitive, non_strWindowsUsername, non_strWindowsPassword, non_strWindows_Domain, non_bolWindowsAuth, non_bolGoogleAnalytics)
 
                 ' Sync runs after each site's crawl and before the next site starts.
                 Dim o_syncLinks As New clsLinks()
@@ -301,10 +301,10 @@ Public Class clsWorkerCrawler : Inherits clsCrawlerWrapperBase
             Next
         Else
             If loggingState = "true" Then
-                Dim o_determineLogging As New clsLogTable
-                o_determineLogging.AddToTable("Error in getting configuration [clsWorkerCrawler, doTask]", strerror)
-                Dim l As New clsLogToTextFile
-                l.AddText("Error in getting configuration [clsWorkerCrawler, doTask] " & strerror & vbCrLf, CurDir() & "\error_" & m_intSite_id & ".txt")
+                Dim o_log As New clsLogTable
+                o_log.AddToTable("Error in getting configuration [clsWorkerCrawler, doTask]", strerror)
+                Dim o_logfile As New clsLogToTextFile
+                o_logfile.AddText("Error in getting configuration [clsWorkerCrawler, doTask] " & strerror & vbCrLf, CurDir() & "\error_" & m_intSite_id & ".txt")
             End If
         End If
 
@@ -330,10 +330,10 @@ Public Class clsWorkerCrawler : Inherits clsCrawlerWrapperBase
             Next
         Else
             If loggingState = "true" Then
-                Dim o_determineLogging As New clsLogTable
-                o_determineLogging.AddToTable("Error in getting configuration [clsWorkerCrawler, doTask]", strerror)
-                Dim l As New clsLogToTextFile
-                l.AddText("Error in getting configuration [clsWorkerCrawler, doTask] " & strerror & vbCrLf, CurDir() & "\error_" & m_intSite_id & ".txt")
+                Dim o_log As New clsLogTable
+                o_log.AddToTable("Error in getting configuration [clsWorkerCrawler, doTask]", strerror)
+                Dim o_logfile As New clsLogToTextFile
+                o_logfile.AddText("Error in getting configuration [clsWorkerCrawler, doTask] " & strerror & vbCrLf, CurDir() & "\error_" & m_intSite_id & ".txt")
             End If
         End If
 
@@ -357,10 +357,10 @@ Public Class clsWorkerCrawler : Inherits clsCrawlerWrapperBase
             Next
         Else
             If loggingState = "true" Then
-                Dim o_determineLogging As New clsLogTable
-                o_determineLogging.AddToTable("Error in getting configuration [clsWorkerCrawler, doTask]", strerror)
-                Dim l As New clsLogToTextFile
-                l.AddText("Error in getting configuration [clsWorkerCrawler, doTask] " & strerror & vbCrLf, CurDir() & "\error_" & m_intSite_id & ".txt")
+                Dim o_log As New clsLogTable
+                o_log.AddToTable("Error in getting configuration [clsWorkerCrawler, doTask]", strerror)
+                Dim o_logfile As New clsLogToTextFile
+                o_logfile.AddText("Error in getting configuration [clsWorkerCrawler, doTask] " & strerror & vbCrLf, CurDir() & "\error_" & m_intSite_id & ".txt")
             End If
         End If
 
@@ -374,7 +374,7 @@ Public Class clsWorkerCrawler : Inherits clsCrawlerWrapperBase
     ''' These three handlers funnel progress from the crawler and both map builders into the single
     ''' OnDisplayWorker event.
     ''' </summary>
-    Private Sub OnDisplay(ByVal url As String, ByVal state As Boolean) Handles URL.DisplayURL
+    Private Sub OnDisplay(ByVal url As String, ByVal state As Boolean) Handles objCrawler.DisplayURL
         RaiseEvent OnDisplayWorker(url, state)
     End Sub
 

@@ -74,7 +74,7 @@ Public Class clsOtherFileTypes
         Return m_strTitle
     End Function
 
-    Private Sub DownloadDoc1(ByVal url As String, ByVal UserAgent As String, ByVal ext As String)
+    Private Sub DownloadDoc(ByVal url As String, ByVal UserAgent As String, ByVal ext As String)
         Try
             Dim request As Net.WebRequest
             request = Net.WebRequest.Create(url)

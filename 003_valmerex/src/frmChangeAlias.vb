@@ -83,7 +83,6 @@ Public Class frmChangeAlias
         tbData = dbHelper.DataTable(strSQL)
         strError = dbHelper.errorMessage
 
-        strError = dbHelper.errorMessage
         If strError <> "" Then
             MessageBox.Show(strError, "Error in getting folder alias")
         ElseIf tbData.Rows.Count > 0 Then

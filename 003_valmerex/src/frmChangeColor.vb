@@ -5,7 +5,7 @@ Public Class frmChangeColor
     ''' <summary>
     ''' Runs on LocationChanged, not Load, so the colour dialog opens whenever the form moves.
     ''' </summary>
-    Private Sub frmChangeColor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.LocationChanged
+    Private Sub frmChangeColor_LocationChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.LocationChanged
 
         ' perform change of color
         If Me.colorDialog.ShowDialog = DialogResult.OK Then

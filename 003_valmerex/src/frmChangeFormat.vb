@@ -28,13 +28,13 @@ Public Class frmChangeFormat
 #End Region
 
 #Region "DB_update"
-    Protected Sub UpdateDb(ByVal amount As String)
-        amount = Replace(amount, "'", "''")
+    Protected Sub UpdateDb(ByVal value As String)
+        value = Replace(value, "'", "''")
         Dim intRows As Integer
-        ' columnName goes in unquoted and must name a tbldefinesite column; only amount has its
+        ' columnName goes in unquoted and must name a tbldefinesite column; only value has its
         ' quotes doubled.
         Dim strSQL As String = " UPDATE tbldefinesite SET " & _
-                            Me.m_columnName & " = '" & amount & "' WHERE recid = " & Me.m_intSite_id
+                            Me.m_columnName & " = '" & value & "' WHERE recid = " & Me.m_intSite_id
         Dim strError As String
         intRows = dbHelper.ExecuteSQL(strSQL)
         strError = dbHelper.errorMessage

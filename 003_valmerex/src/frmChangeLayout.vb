@@ -126,7 +126,6 @@ Public Class frmChangeLayout
         Dim objDT As DataTable
         Dim strSQL As String
         Dim strError As String
-        objDT = New DataTable
 
         strError = ""
         strSQL = "SELECT fontname FROM tblfontlist ORDER BY fontname"
@@ -440,7 +439,7 @@ Public Class frmChangeLayout
 
         Dim strError As String
         Dim strSQL As String
-        Dim objDT As New DataTable
+        Dim objDT As DataTable
         Dim blnReturn As Boolean
         blnReturn = False
 

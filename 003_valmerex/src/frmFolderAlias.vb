@@ -34,8 +34,8 @@ Public Class frmFolderAlias
 
     Dim strSQL As String = ""
     Dim strError As String = ""
-    Dim strValue As String = ""
-    Dim strValue1 As String = ""
+    Dim strFolder As String = ""
+    Dim strFolderAlias As String = ""
     Dim dt As DataTable
     Dim i As Integer
 
@@ -61,12 +61,12 @@ Public Class frmFolderAlias
       End If
     Else
       For i = 0 To dt.Rows.Count - 1
-        strValue = dt.Rows(i)("folder").ToString
-        strValue1 = dt.Rows(i)("folderalias").ToString
+        strFolder = dt.Rows(i)("folder").ToString
+        strFolderAlias = dt.Rows(i)("folderalias").ToString
 
-        lstFolders.Items.Add(strValue)
+        lstFolders.Items.Add(strFolder)
 
-        lstFolders.Items(i).SubItems.Add(strValue1)
+        lstFolders.Items(i).SubItems.Add(strFolderAlias)
       Next
     End If
 
@@ -74,7 +74,7 @@ Public Class frmFolderAlias
 
   Private Sub lstFolders_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstFolders.Click
     Dim lvi As ListViewItem
-    Dim str As String = ""
+    Dim strFolder As String = ""
     Dim lvic As ListView.SelectedListViewItemCollection
     ' Get a collection of all selected items
     lvic = lstFolders.SelectedItems
@@ -82,11 +82,11 @@ Public Class frmFolderAlias
     For Each lvi In lvic
       ' MultiSelect is off, so there is at most one item; with none selected the editor opens with
       ' an empty name.
-      str = lvi.SubItems(0).Text
+      strFolder = lvi.SubItems(0).Text
     Next lvi
 
     changeAlias.siteid = m_intSite_id
-    changeAlias.foldername = str
+    changeAlias.foldername = strFolder
     changeAlias.ShowDialog()
   End Sub
 

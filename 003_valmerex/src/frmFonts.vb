@@ -109,7 +109,6 @@ Public Class frmFonts
         chkState = False
 
         strError = ""
-        datViews = New DataTable
 
         strSQL = "SELECT fontname FROM tblfontlist ORDER BY fontname"
 

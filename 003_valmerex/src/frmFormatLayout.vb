@@ -260,16 +260,16 @@ Public Class frmFormatLayout
             ' "red" give "FONT=Arial SIZE=2 COLOR=red". An empty font gives " SIZE=2 COLOR=red",
             ' with a leading space. All three empty leave the Details cell blank.
             strValue = ""
-            If strFont.ToString <> "" Then
-                strValue = strValue + "FONT=" + strFont.ToString
+            If strFont <> "" Then
+                strValue = strValue + "FONT=" + strFont
             End If
 
-            If strSize.ToString <> "" Then
-                strValue = strValue + " SIZE=" + strSize.ToString
+            If strSize <> "" Then
+                strValue = strValue + " SIZE=" + strSize
             End If
 
-            If strColor.ToString <> "" Then
-                strValue = strValue + " COLOR=" + strColor.ToString
+            If strColor <> "" Then
+                strValue = strValue + " COLOR=" + strColor
             End If
             ' This is the first item added after Clear, so it is Items(0).
             lstFormat.Items.Add(formatNames.titleLayout)
@@ -287,16 +287,16 @@ Public Class frmFormatLayout
             strSize = format.descriptionSize.ToString
             strColor = format.descriptionColor.ToString
             strValue = ""
-            If strFont.ToString <> "" Then
-                strValue = strValue + "FONT=" + strFont.ToString
+            If strFont <> "" Then
+                strValue = strValue + "FONT=" + strFont
             End If
 
-            If strSize.ToString <> "" Then
-                strValue = strValue + " SIZE=" + strSize.ToString
+            If strSize <> "" Then
+                strValue = strValue + " SIZE=" + strSize
             End If
 
-            If strColor.ToString <> "" Then
-                strValue = strValue + " COLOR=" + strColor.ToString
+            If strColor <> "" Then
+                strValue = strValue + " COLOR=" + strColor
             End If
             lstFormat.Items.Add(formatNames.descriptionLayout)
             lstFormat.Items(1).SubItems.Add(strValue)
@@ -313,16 +313,16 @@ Public Class frmFormatLayout
             strSize = format.urlSize.ToString
             strColor = format.urlColor.ToString
             strValue = ""
-            If strFont.ToString <> "" Then
-                strValue = strValue + "FONT=" + strFont.ToString
+            If strFont <> "" Then
+                strValue = strValue + "FONT=" + strFont
             End If
 
-            If strSize.ToString <> "" Then
-                strValue = strValue + " SIZE=" + strSize.ToString
+            If strSize <> "" Then
+                strValue = strValue + " SIZE=" + strSize
             End If
 
-            If strColor.ToString <> "" Then
-                strValue = strValue + " COLOR=" + strColor.ToString
+            If strColor <> "" Then
+                strValue = strValue + " COLOR=" + strColor
             End If
             lstFormat.Items.Add(formatNames.urlLayout)
             lstFormat.Items(2).SubItems.Add(strValue)
@@ -339,16 +339,16 @@ Public Class frmFormatLayout
             strSize = format.extractSize.ToString
             strColor = format.extractColor.ToString
             strValue = ""
-            If strFont.ToString <> "" Then
-                strValue = strValue + "FONT=" + strFont.ToString
+            If strFont <> "" Then
+                strValue = strValue + "FONT=" + strFont
             End If
 
-            If strSize.ToString <> "" Then
-                strValue = strValue + " SIZE=" + strSize.ToString
+            If strSize <> "" Then
+                strValue = strValue + " SIZE=" + strSize
             End If
 
-            If strColor.ToString <> "" Then
-                strValue = strValue + " COLOR=" + strColor.ToString
+            If strColor <> "" Then
+                strValue = strValue + " COLOR=" + strColor
             End If
             lstFormat.Items.Add(formatNames.extractLayout)
             lstFormat.Items(3).SubItems.Add(strValue)
@@ -365,16 +365,16 @@ Public Class frmFormatLayout
             strSize = format.categorySize.ToString
             strColor = format.categoryColor.ToString
             strValue = ""
-            If strFont.ToString <> "" Then
-                strValue = strValue + "FONT=" + strFont.ToString
+            If strFont <> "" Then
+                strValue = strValue + "FONT=" + strFont
             End If
 
-            If strSize.ToString <> "" Then
-                strValue = strValue + " SIZE=" + strSize.ToString
+            If strSize <> "" Then
+                strValue = strValue + " SIZE=" + strSize
             End If
 
-            If strColor.ToString <> "" Then
-                strValue = strValue + " COLOR=" + strColor.ToString
+            If strColor <> "" Then
+                strValue = strValue + " COLOR=" + strColor
             End If
             lstFormat.Items.Add(formatNames.categoryLayout)
             lstFormat.Items(4).SubItems.Add(strValue)
@@ -390,16 +390,16 @@ Public Class frmFormatLayout
             strSize = format.atozSize.ToString
             strColor = format.atozColor.ToString
             strValue = ""
-            If strFont.ToString <> "" Then
-                strValue = strValue + "FONT=" + strFont.ToString
+            If strFont <> "" Then
+                strValue = strValue + "FONT=" + strFont
             End If
 
-            If strSize.ToString <> "" Then
-                strValue = strValue + " SIZE=" + strSize.ToString
+            If strSize <> "" Then
+                strValue = strValue + " SIZE=" + strSize
             End If
 
-            If strColor.ToString <> "" Then
-                strValue = strValue + " COLOR=" + strColor.ToString
+            If strColor <> "" Then
+                strValue = strValue + " COLOR=" + strColor
             End If
             lstFormat.Items.Add(formatNames.atozLayout)
             lstFormat.Items(5).SubItems.Add(strValue)

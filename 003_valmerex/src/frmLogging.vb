@@ -27,9 +27,9 @@ Public Class frmLogging
     ''' </summary>
     Private Sub ChangeTableStyles()
         ' i create a virtual table style for the datagrid
-        Dim ts2 As New DataGridTableStyle
+        Dim tableStyle As New DataGridTableStyle
         ' set the MappingName to the table name
-        ts2.MappingName = "Table"
+        tableStyle.MappingName = "Table"
 
         ' i create a column style for logtext
         Dim TextCol As New DataGridTextBoxColumn
@@ -42,34 +42,34 @@ Public Class frmLogging
 
         ' we add the the DataGridTextBoxColumn to the
         ' GridColumnStyles collectionof the DataGridTableStyle...
-        ts2.GridColumnStyles.Add(TextCol)
+        tableStyle.GridColumnStyles.Add(TextCol)
 
         ' i create a column style for logtype
-        Dim BoolCol As New DataGridTextBoxColumn
+        Dim TypeCol As New DataGridTextBoxColumn
         ' we set different properties for the logtype column.
-        BoolCol.FormatInfo = Nothing
-        BoolCol.HeaderText = "Log type"
-        BoolCol.MappingName = "logtype"
-        BoolCol.ReadOnly = True
-        BoolCol.Width = 170
+        TypeCol.FormatInfo = Nothing
+        TypeCol.HeaderText = "Log type"
+        TypeCol.MappingName = "logtype"
+        TypeCol.ReadOnly = True
+        TypeCol.Width = 170
         ' add the DataGridTextBoxColumn to the table style
-        ts2.GridColumnStyles.Add(BoolCol)
+        tableStyle.GridColumnStyles.Add(TypeCol)
 
         ' i create a column style for logwhen
-        Dim BoolCol2 As New DataGridTextBoxColumn
+        Dim WhenCol As New DataGridTextBoxColumn
         ' we set different properties for the logwhen column.
-        BoolCol2.Format = ""
-        BoolCol2.FormatInfo = Nothing
-        BoolCol2.HeaderText = "Date"
-        BoolCol2.MappingName = "logwhen"
-        BoolCol2.ReadOnly = True
-        BoolCol2.Width = 130
+        WhenCol.Format = ""
+        WhenCol.FormatInfo = Nothing
+        WhenCol.HeaderText = "Date"
+        WhenCol.MappingName = "logwhen"
+        WhenCol.ReadOnly = True
+        WhenCol.Width = 130
         ' add the DataGridTextBoxColumn to the table style
-        ts2.GridColumnStyles.Add(BoolCol2)
+        tableStyle.GridColumnStyles.Add(WhenCol)
 
         ' At the end i add the table style to the TableStyles collection
         ' of the datagrid
-        dgLoggings.TableStyles.Add(ts2)
+        dgLoggings.TableStyles.Add(tableStyle)
     End Sub
     Public Sub refreshdata()
         Dim strSQL As String

@@ -28,7 +28,7 @@ Public Class frmLoggingDetails
     Public Sub RefreshData()
         Dim strErrorMessage As String
 
-        Dim dtLoggings As New DataTable
+        Dim dtLoggings As DataTable
         Dim strSQL As String
 
         strSQL = " SELECT recid, logtext, logtype, logwhen " & _

@@ -45,13 +45,13 @@ Public Class frmPing
         '
         ' set up recid column
         '
-        Dim col As New DataGridViewTextBoxColumn
+        Dim recidColumn As New DataGridViewTextBoxColumn
         ' The key column is hidden but still bound, so every row keeps its recid for the update.
-        col.Visible = False
-        col.DataPropertyName = "recid"
-        col.HeaderText = "Recid"
-        col.Width = 50
-        dgPing.Columns.Add(col)
+        recidColumn.Visible = False
+        recidColumn.DataPropertyName = "recid"
+        recidColumn.HeaderText = "Recid"
+        recidColumn.Width = 50
+        dgPing.Columns.Add(recidColumn)
 
 
         Dim checkBoxColumn As DataGridViewCheckBoxColumn = New DataGridViewCheckBoxColumn()
@@ -60,17 +60,17 @@ Public Class frmPing
         checkBoxColumn.Width = 60
         dgPing.Columns.Add(checkBoxColumn)
 
-        Dim col2 As New DataGridViewTextBoxColumn
-        col2.DataPropertyName = "name"
-        col2.HeaderText = "Name"
-        col2.Width = 120
-        dgPing.Columns.Add(col2)
+        Dim nameColumn As New DataGridViewTextBoxColumn
+        nameColumn.DataPropertyName = "name"
+        nameColumn.HeaderText = "Name"
+        nameColumn.Width = 120
+        dgPing.Columns.Add(nameColumn)
 
-        Dim col3 As New DataGridViewTextBoxColumn
-        col3.DataPropertyName = "url"
-        col3.HeaderText = "URL"
-        col3.Width = 374
-        dgPing.Columns.Add(col3)
+        Dim urlColumn As New DataGridViewTextBoxColumn
+        urlColumn.DataPropertyName = "url"
+        urlColumn.HeaderText = "URL"
+        urlColumn.Width = 374
+        dgPing.Columns.Add(urlColumn)
     End Sub
     '
     ' user wants to update the data

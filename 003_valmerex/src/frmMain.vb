@@ -98,9 +98,9 @@ Public Class frmMain
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim DownloadsDir As IO.DirectoryInfo
-        Dim strTestDir As String
+        Dim strDownloadsDir As String
         Dim objFiles As IO.FileInfo
-        Dim textFile As IO.FileInfo
+        Dim iconFile As IO.FileInfo
         Dim objLicense As EncryptedLicense
 
         ' Mono raises Load again when ShowInTaskbar re-creates the window (the tray's Open); the
@@ -193,10 +193,9 @@ Public Class frmMain
                 .Text = "Site Map Generator"
                 .ContextMenu = IconMenu
             End With
-            strTestDir = CurDir()
-            textFile = New IO.FileInfo(CurDir() & "\Icon.ico")
+            iconFile = New IO.FileInfo(CurDir() & "\Icon.ico")
             ' An Icon.ico in the working directory replaces the form's icon for the tray.
-            If textFile.Exists Then
+            If iconFile.Exists Then
                 TrayIcon.Icon = New Drawing.Icon(CurDir() & "\Icon.ico")
             End If
             'END TRAY CODE
@@ -249,8 +248,8 @@ Public Class frmMain
             'Delete all files in DownLoads folder on start
             Try
 
-                strTestDir = CurDir() & "\downloads\"
-                DownloadsDir = New IO.DirectoryInfo(strTestDir)
+                strDownloadsDir = CurDir() & "\downloads\"
+                DownloadsDir = New IO.DirectoryInfo(strDownloadsDir)
                 If Not DownloadsDir.Exists Then
                     DownloadsDir.Create()
                 Else
@@ -326,27 +325,27 @@ Public Class frmMain
 
     Private Sub DisplaySites()
         Dim oSites As New clsDefineSite
-        Dim dt As DataRowCollection
+        Dim rows As DataRowCollection
         Dim intOuterIndex As Integer
 
         CtrlSiteManager.lstSites.Items.Clear()
-        dt = oSites.SiteDetails
+        rows = oSites.SiteDetails
 
         ' Items are indexed by row number, which holds only because the list is cleared first and
         ' one item is added per row.
-        For intOuterIndex = 0 To dt.Count - 1
+        For intOuterIndex = 0 To rows.Count - 1
             'list view properties
-            CtrlSiteManager.lstSites.Items.Add(dt(intOuterIndex).Item("sitename").ToString())
+            CtrlSiteManager.lstSites.Items.Add(rows(intOuterIndex).Item("sitename").ToString())
 
             'get active flag and convert true/false to readable yes/no 
-            If dt(intOuterIndex).Item("active").ToString() = "1" Then
+            If rows(intOuterIndex).Item("active").ToString() = "1" Then
                 CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add("Yes")
             Else
                 CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add("No")
             End If
 
             'get active html sitemap flag and convert true/false to readable yes/no 
-            If dt(intOuterIndex).Item("activehtmlsitemap").ToString() = "1" Then
+            If rows(intOuterIndex).Item("activehtmlsitemap").ToString() = "1" Then
                 CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add("Yes")
             Else
                 CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add("No")
@@ -354,36 +353,36 @@ Public Class frmMain
 
 
             'get enable schedule flag and convert true/false to readable yes/no 
-            If CBool(dt(intOuterIndex).Item("enable_schedule").ToString()) Then
+            If CBool(rows(intOuterIndex).Item("enable_schedule").ToString()) Then
                 CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add("Yes")
             Else
                 CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add("No")
             End If
 
             'get useRobots flag and convert true/false to readable yes/no 
-            If dt(intOuterIndex).Item("userobots").ToString() = "1" Then
+            If rows(intOuterIndex).Item("userobots").ToString() = "1" Then
                 CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add("Yes")
             Else
                 CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add("No")
             End If
 
             'check values from database for last run, ftp and ping times
-            If IsDBNull(dt(intOuterIndex).Item("last_crawled")) Then
+            If IsDBNull(rows(intOuterIndex).Item("last_crawled")) Then
                 CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add("")
             Else
-                CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add(dt(intOuterIndex).Item("last_crawled").ToString())
+                CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add(rows(intOuterIndex).Item("last_crawled").ToString())
             End If
 
-            If IsDBNull(dt(intOuterIndex).Item("last_ftp")) Then
+            If IsDBNull(rows(intOuterIndex).Item("last_ftp")) Then
                 CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add("")
             Else
-                CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add(dt(intOuterIndex).Item("last_ftp").ToString())
+                CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add(rows(intOuterIndex).Item("last_ftp").ToString())
             End If
 
-            If IsDBNull(dt(intOuterIndex).Item("last_ping")) Then
+            If IsDBNull(rows(intOuterIndex).Item("last_ping")) Then
                 CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add("")
             Else
-                CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add(dt(intOuterIndex).Item("last_ping").ToString())
+                CtrlSiteManager.lstSites.Items(intOuterIndex).SubItems.Add(rows(intOuterIndex).Item("last_ping").ToString())
             End If
 
 
@@ -512,7 +511,6 @@ Public Class frmMain
 
         'Schedule processing
         intOuterIndex = 0
-        dt = New DataTable
         strError = ""
         Dim oSitePage As New clsDefineSite
 
@@ -636,8 +634,8 @@ Public Class frmMain
                 ' read at startup.
                 If Globals.loggingState = "true" Then
                     'begin logging for messages
-                    Dim loggerType As New clsLogTable
-                    loggerType.AddToTable("Error in getting configuration [frmMain, Schedule] ", strError)
+                    Dim logTable As New clsLogTable
+                    logTable.AddToTable("Error in getting configuration [frmMain, Schedule] ", strError)
 
                     Dim logwriter As New clsLogToTextFile
                     logwriter.AddText("Error in getting configuration [frmMain, Schedule] " & strError, CurDir() & "\error.txt")
@@ -668,12 +666,12 @@ Public Class frmMain
     End Sub
 
     Private Sub StartCrawl()
-        ' StopCrawl is what shows the site list, checks the connection and then calls runall.
-        StopCrawl()
+        ' RunAllIfConnected shows the site list, checks the connection and then calls runall.
+        RunAllIfConnected()
 
     End Sub
 
-    Private Sub StopCrawl()
+    Private Sub RunAllIfConnected()
         Dim objState As clsInternetState
 
         CtrlSiteSetUp.Visible = False
@@ -694,8 +692,8 @@ Public Class frmMain
 
         TurnOffButtons()
         If Globals.loggingState = "true" Then
-            Dim loggerType As New clsLogTable
-            loggerType.AddToTable("Crawling Started [clsMain, CrawlerEventStarted]", "Crawling Started ")
+            Dim logTable As New clsLogTable
+            logTable.AddToTable("Crawling Started [clsMain, CrawlerEventStarted]", "Crawling Started ")
         End If
 
     End Sub
@@ -712,8 +710,8 @@ Public Class frmMain
 
         'Crawler finished
         If Globals.loggingState = "true" Then
-            Dim loggerType As New clsLogTable
-            loggerType.AddToTable("Crawling finished [frmMain, CrawlerEventHandler]", "Crawling Finished")
+            Dim logTable As New clsLogTable
+            logTable.AddToTable("Crawling finished [frmMain, CrawlerEventHandler]", "Crawling Finished")
         End If
 
         TurnOnButtons()
@@ -916,7 +914,6 @@ Public Class frmMain
     End Sub
 
     Private Sub HelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem.Click
-        Dim help As New frmHelp
         My.Forms.frmHelp.ShowDialog()
     End Sub
 

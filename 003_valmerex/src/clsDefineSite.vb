@@ -109,7 +109,7 @@ Public Class clsDefineSite
             Dim strSQL As String = ""
             Dim lngRecid As Integer
             Dim strE As String = ""
-            Dim tbl As New DataTable
+            Dim tbl As DataTable
 
             strSQL = "SELECT recid FROM tblDefineSite WHERE sitename = '" & Replace(sitename, "'", "''") & "'"
 
@@ -151,7 +151,7 @@ Public Class clsDefineSite
     ''' </summary>
     Public ReadOnly Property SiteName(ByVal recid As Integer) As String
         Get
-            Dim tbl As New DataTable
+            Dim tbl As DataTable
             Dim strSQL As String = ""
             Dim strE As String = ""
             Dim strSitename As String = ""
@@ -186,9 +186,9 @@ Public Class clsDefineSite
         Get
 
             Dim strSQL As String = ""
-            Dim tbl As New DataTable
+            Dim tbl As DataTable
             Dim strE As String = ""
-            Dim strData As DataRowCollection = Nothing
+            Dim rows As DataRowCollection = Nothing
 
             strSQL = "SELECT sitename, active, activehtmlsitemap, userobots, last_crawled, last_ftp, last_ping, enable_schedule FROM tblDefineSite ORDER BY sitename "
 
@@ -196,12 +196,12 @@ Public Class clsDefineSite
             strE = dbHelper.errorMessage
 
             If strE = "" Then
-                strData = tbl.Rows
+                rows = tbl.Rows
             Else
                 MsgBox(strE)
             End If
 
-            Return strData
+            Return rows
 
         End Get
     End Property
@@ -295,8 +295,6 @@ Public Class clsDefineSite
 
                 ' The empty check keeps Substring from reading at index -1.
                 If strRootSite <> "" Then
-                    Dim x As String = strRootSite.Substring((strRootSite.Length - 1), 1)
-
                     If strRootSite.Substring((strRootSite.Length - 1), 1) <> "/" Then
                         strRootSite = strRootSite + "/"
                     End If
@@ -403,7 +401,7 @@ Public Class clsDefineSite
 
         Get
 
-            Dim tbl As New DataTable
+            Dim tbl As DataTable
             Dim strE As String = ""
             Dim strSQL As String = ""
             Dim strOutputFolder As String
@@ -431,7 +429,6 @@ Public Class clsDefineSite
 
                 ' Guards Substring against an empty string.
                 If strOutputFolder <> "" Then
-                    Dim x As String = strOutputFolder.Substring((strOutputFolder.Length - 1), 1)
                     If strOutputFolder.Substring((strOutputFolder.Length - 1), 1) = "\" Then
                         strOutputFolder = strOutputFolder.Substring(0, (strOutputFolder.Length - 1))
                     End If
@@ -490,7 +487,7 @@ Public Class clsDefineSite
     ''' </summary>
     Public ReadOnly Property isNotify() As Boolean
         Get
-            Dim tbl As New DataTable
+            Dim tbl As DataTable
             Dim strE As String
             Dim strSQL As String = ""
             Dim flg As Boolean = False
@@ -533,12 +530,12 @@ Public Class clsDefineSite
     Public ReadOnly Property isScheduled() As Boolean
         Get
             Dim flg As Boolean
-            Dim tbl As New DataTable
-            Dim lng As Integer
+            Dim tbl As DataTable
+            Dim recordCount As Integer
             Dim strE As String = ""
             Dim strSQL As String = ""
 
-            lng = 0
+            recordCount = 0
 
             strSQL = " SELECT count(recid) as recordcount FROM tbldefinesite WHERE enable_schedule = 1 "
 
@@ -548,10 +545,10 @@ Public Class clsDefineSite
             If strE = "" Then
 
                 If tbl.Rows.Count > 0 Then
-                    lng = CInt(tbl.Rows(0).Item("recordcount"))
+                    recordCount = CInt(tbl.Rows(0).Item("recordcount"))
                 End If
 
-                If lng > 0 Then
+                If recordCount > 0 Then
                     flg = True
                 Else
                     flg = False
@@ -583,7 +580,7 @@ Public Class clsDefineSite
     ''' </summary>
     Public ReadOnly Property isXMLSiteMapActive(ByVal site_id As Integer) As Boolean
         Get
-            Dim tbl As New DataTable
+            Dim tbl As DataTable
             Dim strE As String = ""
             Dim strSQL As String
             Dim flg As Boolean
@@ -631,7 +628,7 @@ Public Class clsDefineSite
     ''' </summary>
     Public ReadOnly Property isHTMLSiteMapActive(ByVal site_id As Integer) As Boolean
         Get
-            Dim tbl As New DataTable
+            Dim tbl As DataTable
             Dim strE As String = ""
             Dim strSQL As String
             Dim flg As Boolean
@@ -677,7 +674,7 @@ Public Class clsDefineSite
     Public ReadOnly Property doesSiteNameExist(ByVal sitename As String) As Boolean
 
         Get
-            Dim tbl As New DataTable
+            Dim tbl As DataTable
             Dim strE As String = ""
             Dim strSQL As String
             Dim flg As Boolean
@@ -724,7 +721,7 @@ Public Class clsDefineSite
     Public ReadOnly Property [GetNotify](ByVal siteid As Integer) As Boolean
         Get
 
-            Dim tbl As New DataTable
+            Dim tbl As DataTable
             Dim strE As String = ""
             Dim strSQL As String
             Dim flag As Boolean = False
@@ -767,7 +764,7 @@ Public Class clsDefineSite
     ''' </summary>
     Public ReadOnly Property [GetFTP](ByVal siteid As Integer) As Boolean
         Get
-            Dim tbl As New DataTable
+            Dim tbl As DataTable
             Dim strE As String = ""
             Dim strSQL As String
             Dim flag As Boolean
@@ -812,7 +809,7 @@ Public Class clsDefineSite
         Get
 
             Dim strE As String = ""
-            Dim tbl As New DataTable
+            Dim tbl As DataTable
             Dim strSQL As String
 
             strSQL = " SELECT categories FROM tbldefinesite WHERE recid = " & siteid

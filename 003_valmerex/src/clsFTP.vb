@@ -157,7 +157,7 @@ Public Class clsFTP
     Public Function UploadFile() As String
 
         Dim strErr As String
-        Dim strURI As String = ""
+        Dim strRemoteFilename As String = ""
         Dim strLocalFilename As String
         Dim url As String
 
@@ -198,12 +198,12 @@ Public Class clsFTP
 
             ' Only the part after the last backslash names the remote file, e.g.
             ' C:\maps\sitemap.xml is uploaded as sitemap.xml.
-            strURI = GetLocalFileName(strLocalFilename)
+            strRemoteFilename = GetLocalFileName(strLocalFilename)
 
             ' In VB an unset (Nothing) directory also compares equal to "", so it takes this
             ' branch.
             If (HostDirectory = "") Then
-                url = "ftp://" & ftpHost & ":" & ftpPort & "/" & strURI
+                url = "ftp://" & ftpHost & ":" & ftpPort & "/" & strRemoteFilename
             Else
 
                 If HostDirectory.Substring(0, 1) <> "/" Then
@@ -214,7 +214,7 @@ Public Class clsFTP
                     HostDirectory = HostDirectory + "/"
                 End If
 
-                url = "ftp://" & ftpHost & ":" & ftpPort & HostDirectory & strURI
+                url = "ftp://" & ftpHost & ":" & ftpPort & HostDirectory & strRemoteFilename
 
             End If
 
@@ -227,18 +227,13 @@ Public Class clsFTP
             ' Opened read-only; the outer Finally closes it on every path.
             fStream = New FileStream(strLocalFilename, FileMode.Open, FileAccess.Read)
 
-            Dim bytesTotal As Long = fStream.Length()
-
             Dim Content() As [Byte]
-            Dim Written As Long
             Dim readVal As Long ' Holds # of bytes read in
-            Dim compared As Long
-            Dim temp As Integer
-            Dim loop1 As Integer
+            Dim bufferSize As Integer
 
             Try
                 Dim reqUpload As FtpWebRequest
-                Dim strResponse As Stream
+                Dim requestStream As Stream
                 Dim u As Uri = New Uri(url)
 
                 Dim resp As WebResponse
@@ -260,23 +255,20 @@ Public Class clsFTP
                 readVal = 1
                 ' New Byte(4096) has 4097 elements because the bound is inclusive, but each read
                 ' fills at most 4096.
-                temp = 4096
-                Content = New [Byte](temp) {}
-                Written = 0
-                compared = 0
-                loop1 = 0
+                bufferSize = 4096
+                Content = New [Byte](bufferSize) {}
 
                 ' Send file
-                strResponse = reqUpload.GetRequestStream()
+                requestStream = reqUpload.GetRequestStream()
 
                 Try
                     ' readVal starts at 1 only to enter the loop; Read returns 0 at end of file.
                     Do While readVal <> 0
-                        readVal = fStream.Read(Content, 0, temp)
+                        readVal = fStream.Read(Content, 0, bufferSize)
 
                         ' Write file to response stream
                         If readVal > 0 Then
-                            strResponse.Write(Content, 0, readVal)
+                            requestStream.Write(Content, 0, readVal)
                         End If
 
                         ' BandWidthReduction is a pause in milliseconds after each chunk. For
@@ -296,11 +288,11 @@ Public Class clsFTP
 
                 Finally
 
-                    If Not strResponse Is Nothing Then
+                    If Not requestStream Is Nothing Then
 
                         ' The request stream must be closed before GetResponse, because the server
                         ' only completes the upload and reports its status once the data ends.
-                        strResponse.Close()
+                        requestStream.Close()
 
                         ' This runs in Finally, so it also runs after a write failure. An
                         ' exception here reaches the outer Catch.
@@ -308,7 +300,7 @@ Public Class clsFTP
                         resp.Close()
 
                         resp = Nothing
-                        strResponse = Nothing
+                        requestStream = Nothing
                         reqUpload = Nothing
                     End If
 

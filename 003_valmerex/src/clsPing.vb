@@ -14,16 +14,16 @@ Public Class clsPing
 
     Public Sub PingAll(ByVal site As Integer)
 
-        Dim o_clsOptions As New clsDefineSite
+        Dim o_site As New clsDefineSite
 
         ' Encoded because it is appended directly to each service's url.
-        Dim strPingURL As String = System.Web.HttpUtility.UrlEncode(o_clsOptions.PingURL(site))
+        Dim strPingURL As String = System.Web.HttpUtility.UrlEncode(o_site.PingURL(site))
         Dim strError, strSQL, mypage As String
         Dim strURL As String
         Dim intNumber As Integer
         Dim o_getpingpage As clsGetURL
 
-        Dim tblPingURLs As New System.Data.DataTable
+        Dim tblPingURLs As System.Data.DataTable
 
         strSQL = " SELECT url, name FROM tblping WHERE ping = 1 "
 

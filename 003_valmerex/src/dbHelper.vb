@@ -156,14 +156,13 @@ Public Class dbHelper
         Dim strConnect As String
         Dim dt As New DataTable
         Dim ds As New DataSet
-        Dim iRows As Integer
         strConnect = databaseConnection
 
         If isSQLServer = True Then
             Dim conn As New SqlConnection
-            Dim cmd As New SqlCommand
+            Dim cmd As SqlCommand
 
-            Dim da As New SqlDataAdapter
+            Dim da As SqlDataAdapter
             Try
                 conn = New SqlConnection(strConnect)
                 cmd = New SqlCommand(storedProcedure, conn)
@@ -178,7 +177,6 @@ Public Class dbHelper
                 ' procedure yields no result set, Tables(0) throws, and the error is caught and
                 ' recorded.
                 dt = ds.Tables(0)
-                iRows = dt.Rows.Count
                 Return dt
             Catch ex As Exception
                 m_err = ex.Message
@@ -190,8 +188,8 @@ Public Class dbHelper
             End Try
         Else
             Dim conn As New OleDbConnection
-            Dim cmd As New OleDbCommand
-            Dim da As New OleDbDataAdapter
+            Dim cmd As OleDbCommand
+            Dim da As OleDbDataAdapter
             Try
                 conn = New OleDbConnection(strConnect)
                 cmd = New OleDbCommand(storedProcedure, conn)
@@ -203,7 +201,6 @@ Public Class dbHelper
                 da = New OleDbDataAdapter(cmd)
                 da.Fill(ds)
                 dt = ds.Tables(0)
-                iRows = dt.Rows.Count
                 Return dt
             Catch ex As Exception
                 m_err = ex.Message
@@ -228,9 +225,9 @@ Public Class dbHelper
 
         If isSQLServer = True Then
             Dim conn As New SqlConnection
-            Dim cmd As New SqlCommand
+            Dim cmd As SqlCommand
 
-            Dim da As New SqlDataAdapter
+            Dim da As SqlDataAdapter
             Try
                 conn = New SqlConnection(strConnect)
                 cmd = New SqlCommand(storedProc, conn)
@@ -248,8 +245,8 @@ Public Class dbHelper
             End Try
         Else
             Dim conn As New OleDbConnection
-            Dim cmd As New OleDbCommand
-            Dim da As New OleDbDataAdapter
+            Dim cmd As OleDbCommand
+            Dim da As OleDbDataAdapter
             Try
                 conn = New OleDbConnection(strConnect)
                 cmd = New OleDbCommand(storedProc, conn)
@@ -282,9 +279,8 @@ Public Class dbHelper
 
         If isSQLServer = True Then
             Dim conn As New SqlConnection
-            Dim da As New SqlDataAdapter
+            Dim da As SqlDataAdapter
             Dim ds As New DataSet
-            Dim iRows As Integer
             Try
                 conn = New SqlConnection(strConnect)
                 conn.Open()
@@ -292,7 +288,6 @@ Public Class dbHelper
                 da.Fill(ds)
                 ds.Dispose()
                 dt = ds.Tables(0)
-                iRows = dt.Rows.Count
                 Return dt
             Catch ex As Exception
                 m_err = ex.Message
@@ -304,9 +299,8 @@ Public Class dbHelper
             End Try
         Else
             Dim conn As New OleDbConnection
-            Dim da As New OleDbDataAdapter
+            Dim da As OleDbDataAdapter
             Dim ds As New DataSet
-            Dim iRows As Integer
             Try
                 conn = New OleDbConnection(strConnect)
                 conn.Open()
@@ -314,7 +308,6 @@ Public Class dbHelper
                 da.Fill(ds)
                 ds.Dispose()
                 dt = ds.Tables(0)
-                iRows = dt.Rows.Count
                 Return dt
             Catch ex As Exception
                 m_err = ex.Message
@@ -392,7 +385,7 @@ Public Class dbHelper
             Dim da As New SqlDataAdapter(sql, conn)
             ' The builder is never read, but creating it attaches it to da. Without it, Update has
             ' no commands for changed rows and throws.
-            Dim cmd As New SqlCommandBuilder(da)
+            Dim builder As New SqlCommandBuilder(da)
             ' Send the changed rows to the database.
             Dim rows() As DataRow = changedrows.ToArray(GetType(DataRow))
             ' Every item in changedrows must be a DataRow or ToArray throws. Each row is sent as
@@ -403,7 +396,7 @@ Public Class dbHelper
             Using conn As New OleDbConnection(databaseConnection)
             conn.Open()
             Dim da As New OleDbDataAdapter(sql, conn)
-            Dim cmd As New OleDbCommandBuilder(da)
+            Dim builder As New OleDbCommandBuilder(da)
             ' Send the changed rows to the database.
             Dim rows() As DataRow = changedrows.ToArray(GetType(DataRow))
             da.Update(rows)

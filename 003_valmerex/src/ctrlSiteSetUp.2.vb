@@ -15,7 +15,7 @@ Partial Public Class ctrlSiteSetUp
 #End Region
 
 
-    Private Sub ctrlSetUp_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctrlSiteSetUp_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         m_strConnect = connection
         databaseConnection = m_strConnect
 
@@ -89,7 +89,6 @@ Partial Public Class ctrlSiteSetUp
     End Sub
     Public Sub RefreshData()
 
-        Dim dsDefineSite As New DataSet()
         Dim dtDefineSite As DataTable
         Dim strSQL As String
 
@@ -330,16 +329,14 @@ Partial Public Class ctrlSiteSetUp
 
         Dim strColumn As String = e.Column.ColumnName
         Dim strProposedValue As String
-        Dim dp As Type = e.Column.DataType
         Dim strType As String
-        strType = dp.ToString
+        strType = e.Column.DataType.ToString
         strProposedValue = e.ProposedValue
 
         If strColumn = "datelastmod" Then
-            Dim day, month, monthtext As String
+            Dim day, month As String
             day = dtPicker.Value.Day.ToString
             month = dtPicker.Value.Month.ToString
-            monthtext = dtPicker.Value.Month.ToString
 
             If Len(day) = 1 Then
                 day = "0" & day
@@ -352,10 +349,9 @@ Partial Public Class ctrlSiteSetUp
 
 
         If strColumn = "datefrom" Then
-            Dim day, month, monthtext As String
+            Dim day, month As String
             day = dtDate.Value.Day.ToString
             month = dtDate.Value.Month.ToString
-            monthtext = dtDate.Value.Month.ToString
 
             If Len(day) = 1 Then
                 day = "0" & day
@@ -380,7 +376,7 @@ Partial Public Class ctrlSiteSetUp
         Dim strSQL As String
 
         Dim intUID As Integer
-        intUID = Convert.ToInt16(Me.txtRecId.Text.ToString)
+        intUID = Convert.ToInt16(Me.txtRecId.Text)
 
         Dim objCrypt As clsCrypt
 
@@ -513,7 +509,7 @@ Partial Public Class ctrlSiteSetUp
 
         If Me.txtPriority.Text <> "" Then
 
-            Dim toCheck As String = Me.txtPriority.Text.ToString
+            Dim toCheck As String = Me.txtPriority.Text
             Dim regex As New Regex("^\d*.{1}\d*$", RegexOptions.IgnoreCase)
             Dim validated As Boolean = True
 
@@ -524,7 +520,7 @@ Partial Public Class ctrlSiteSetUp
                 ' second, ensure that the parsed string can actually be parsed to a number
                 ' without the overflow problem
                 Try
-                    If Convert.ToSingle(Me.txtPriority.Text.ToString) > 1 Or Convert.ToSingle(Me.txtPriority.Text.ToString) < 0 Then
+                    If Convert.ToSingle(Me.txtPriority.Text) > 1 Or Convert.ToSingle(Me.txtPriority.Text) < 0 Then
                         validated = False
                     End If
                 Catch
@@ -558,7 +554,7 @@ Partial Public Class ctrlSiteSetUp
                 ' second, ensure that the parsed string can actually be parsed to a number
                 ' without the overflow problem
                 Try
-                    If Convert.ToSingle(Me.txtPort.Text.ToString) < 0 Then
+                    If Convert.ToSingle(Me.txtPort.Text) < 0 Then
                         validated = False
                     End If
                 Catch
@@ -631,7 +627,7 @@ Partial Public Class ctrlSiteSetUp
         strError = ""
 
         SetCheckBoxes(True)
-        sid = Convert.ToInt16(Me.txtRecId.Text.ToString)
+        sid = Convert.ToInt16(Me.txtRecId.Text)
 
         strSQL = "UPDATE tbldefinesite SET daily = 1 " & _
                  "WHERE recid = " & sid
@@ -672,7 +668,7 @@ Partial Public Class ctrlSiteSetUp
         strError = ""
 
         SetCheckBoxes(False)
-        sid = Convert.ToInt16(Me.txtRecId.Text.ToString)
+        sid = Convert.ToInt16(Me.txtRecId.Text)
 
         strSQL = "UPDATE tbldefinesite SET daily = 0 " & _
                  "WHERE recid = " & sid
@@ -712,7 +708,7 @@ Partial Public Class ctrlSiteSetUp
         strError = ""
 
         SetCheckBoxes(False)
-        sid = Convert.ToInt16(Me.txtRecId.Text.ToString)
+        sid = Convert.ToInt16(Me.txtRecId.Text)
 
         strSQL = "UPDATE tbldefinesite SET daily = 0 " & _
                  "WHERE recid = " & sid

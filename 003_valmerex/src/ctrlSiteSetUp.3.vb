@@ -26,7 +26,7 @@ Partial Public Class ctrlSiteSetUp
         ' txtRecId must hold a whole number from -32768 to 32767. Empty or other text makes
         ' Convert.ToInt16 throw before any SQL runs. The same rule applies wherever txtRecId or
         ' lblSiteRecid goes through Convert.ToInt16.
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
         Dim MondayValue As String
 
         ' CheckState converts to Boolean here, so Checked and Indeterminate both save "1" and only
@@ -64,7 +64,7 @@ Partial Public Class ctrlSiteSetUp
         Dim SQLerr As String
         Dim RecCount As Integer
 
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
         Dim TuesdayValue As String
 
         If chkTuesday.CheckState Then
@@ -93,7 +93,7 @@ Partial Public Class ctrlSiteSetUp
         Dim SQLerr As String
         Dim RecCount As Integer
 
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
         Dim WednesdayValue As String
 
         If chkWednesday.CheckState Then
@@ -122,7 +122,7 @@ Partial Public Class ctrlSiteSetUp
         Dim SQLerr As String
         Dim RecCount As Integer
 
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
         Dim ThursdayValue As String
         If chkThursday.CheckState Then
             ThursdayValue = "1"
@@ -149,7 +149,7 @@ Partial Public Class ctrlSiteSetUp
         Dim errF As String = ""
         Dim SQLerr As String
         Dim RecCount As Integer
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
         Dim FridayValue As String
 
         If chkFriday.CheckState Then
@@ -176,17 +176,17 @@ Partial Public Class ctrlSiteSetUp
         Dim errSa As String = ""
         Dim SQLerr As String
         Dim RecCount As Integer
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim SatdayValue As String
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
+        Dim SaturdayValue As String
 
         If chkSaturday.CheckState Then
-            SatdayValue = "1"
+            SaturdayValue = "1"
             radDaily.Checked = True
         Else
-            SatdayValue = "0"
+            SaturdayValue = "0"
         End If
 
-        sqlSa = "UPDATE tbldefinesite SET sat = " & SatdayValue & " WHERE recid = " & CType(RecId, String)
+        sqlSa = "UPDATE tbldefinesite SET sat = " & SaturdayValue & " WHERE recid = " & CType(RecId, String)
         RecCount = dbhelper.executeSQL(sqlSa)
 
         errSa = dbhelper.errorMessage
@@ -204,7 +204,7 @@ Partial Public Class ctrlSiteSetUp
         Dim errSu As String = ""
         Dim SQLerr As String
         Dim RecCount As Integer
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
         Dim SundayValue As String
 
         If chkSunday.CheckState Then
@@ -229,28 +229,28 @@ Partial Public Class ctrlSiteSetUp
     Private Sub chkTitle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkTitle.Click
 
         'save to database
-        Dim sqlSu As String
-        Dim errSu As String = ""
+        Dim sqlTitle As String
+        Dim errTitle As String = ""
         Dim SQLerr As String
         Dim RecCount As Integer
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim SundayValue As String
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
+        Dim TitleValue As String
 
         If chkTitle.CheckState Then
-            SundayValue = "1"
+            TitleValue = "1"
         Else
-            SundayValue = "0"
+            TitleValue = "0"
         End If
 
         ' The title, description, url and extracts handlers save an on/off flag the same way as
         ' the weekdays, but they do not touch the schedule option.
-        sqlSu = "UPDATE tbldefinesite SET title = " & SundayValue & " WHERE recid = " & CType(RecId, String)
-        RecCount = dbhelper.executeSQL(sqlSu)
+        sqlTitle = "UPDATE tbldefinesite SET title = " & TitleValue & " WHERE recid = " & CType(RecId, String)
+        RecCount = dbhelper.executeSQL(sqlTitle)
 
-        errSu = dbhelper.errorMessage
+        errTitle = dbhelper.errorMessage
 
-        If errSu <> "" Then
-            SQLerr = errSu & " " & sqlSu
+        If errTitle <> "" Then
+            SQLerr = errTitle & " " & sqlTitle
             MsgBox(SQLerr)
         End If
 
@@ -259,26 +259,26 @@ Partial Public Class ctrlSiteSetUp
     Private Sub chkDescription_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDescription.Click
 
         'save to database
-        Dim sqlSu As String
-        Dim errSu As String = ""
+        Dim sqlDescription As String
+        Dim errDescription As String = ""
         Dim SQLerr As String
         Dim RecCount As Integer
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim SundayValue As String
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
+        Dim DescriptionValue As String
 
         If chkDescription.CheckState Then
-            SundayValue = "1"
+            DescriptionValue = "1"
         Else
-            SundayValue = "0"
+            DescriptionValue = "0"
         End If
 
-        sqlSu = "UPDATE tbldefinesite SET description = " & SundayValue & " WHERE recid = " & CType(RecId, String)
-        RecCount = dbhelper.executeSQL(sqlSu)
+        sqlDescription = "UPDATE tbldefinesite SET description = " & DescriptionValue & " WHERE recid = " & CType(RecId, String)
+        RecCount = dbhelper.executeSQL(sqlDescription)
 
-        errSu = dbhelper.errorMessage
+        errDescription = dbhelper.errorMessage
 
-        If errSu <> "" Then
-            SQLerr = errSu & " " & sqlSu
+        If errDescription <> "" Then
+            SQLerr = errDescription & " " & sqlDescription
             MsgBox(SQLerr)
         End If
 
@@ -287,26 +287,26 @@ Partial Public Class ctrlSiteSetUp
     Private Sub chkURL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkURL.Click
 
         'save to database
-        Dim sqlSu As String
-        Dim errSu As String = ""
+        Dim sqlURL As String
+        Dim errURL As String = ""
         Dim SQLerr As String
         Dim RecCount As Integer
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim SundayValue As String
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
+        Dim URLValue As String
 
         If chkURL.CheckState Then
-            SundayValue = "1"
+            URLValue = "1"
         Else
-            SundayValue = "0"
+            URLValue = "0"
         End If
 
-        sqlSu = "UPDATE tbldefinesite SET url = " & SundayValue & " WHERE recid = " & CType(RecId, String)
-        RecCount = dbhelper.executeSQL(sqlSu)
+        sqlURL = "UPDATE tbldefinesite SET url = " & URLValue & " WHERE recid = " & CType(RecId, String)
+        RecCount = dbhelper.executeSQL(sqlURL)
 
-        errSu = dbhelper.errorMessage
+        errURL = dbhelper.errorMessage
 
-        If errSu <> "" Then
-            SQLerr = errSu & " " & sqlSu
+        If errURL <> "" Then
+            SQLerr = errURL & " " & sqlURL
             MsgBox(SQLerr)
         End If
 
@@ -316,26 +316,26 @@ Partial Public Class ctrlSiteSetUp
     Private Sub chkExtract_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkExtract.Click
 
         'save to database
-        Dim sqlSu As String
-        Dim errSu As String = ""
+        Dim sqlExtract As String
+        Dim errExtract As String = ""
         Dim SQLerr As String
         Dim RecCount As Integer
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim SundayValue As String
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
+        Dim ExtractValue As String
 
         If chkExtract.CheckState Then
-            SundayValue = "1"
+            ExtractValue = "1"
         Else
-            SundayValue = "0"
+            ExtractValue = "0"
         End If
 
-        sqlSu = "UPDATE tbldefinesite SET extracts = " & SundayValue & " WHERE recid = " & CType(RecId, String)
-        RecCount = dbhelper.executeSQL(sqlSu)
+        sqlExtract = "UPDATE tbldefinesite SET extracts = " & ExtractValue & " WHERE recid = " & CType(RecId, String)
+        RecCount = dbhelper.executeSQL(sqlExtract)
 
-        errSu = dbhelper.errorMessage
+        errExtract = dbhelper.errorMessage
 
-        If errSu <> "" Then
-            SQLerr = errSu & " " & sqlSu
+        If errExtract <> "" Then
+            SQLerr = errExtract & " " & sqlExtract
             MsgBox(SQLerr)
         End If
 
@@ -344,40 +344,40 @@ Partial Public Class ctrlSiteSetUp
     Private Sub chkEnable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkEnable.Click
 
         'save to database
-        Dim sqlSu As String
-        Dim errSu As String = ""
+        Dim sqlEnable As String
+        Dim errEnable As String = ""
         Dim SQLerr As String
         Dim RecCount As Integer
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim SundayValue As String
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
+        Dim EnableValue As String
 
         If chkEnable.CheckState Then
-            SundayValue = "1"
+            EnableValue = "1"
         Else
-            SundayValue = "0"
+            EnableValue = "0"
         End If
 
         ' The enable flag and the start time and date are written as two separate updates. If the
         ' first fails, the second still runs, and each failure shows its own message.
-        sqlSu = "UPDATE tbldefinesite SET enable_schedule = " & SundayValue & " WHERE recid = " & CType(RecId, String)
-        RecCount = dbhelper.executeSQL(sqlSu)
+        sqlEnable = "UPDATE tbldefinesite SET enable_schedule = " & EnableValue & " WHERE recid = " & CType(RecId, String)
+        RecCount = dbhelper.executeSQL(sqlEnable)
 
-        errSu = dbhelper.errorMessage
+        errEnable = dbhelper.errorMessage
 
-        If errSu <> "" Then
-            SQLerr = errSu & " " & sqlSu
+        If errEnable <> "" Then
+            SQLerr = errEnable & " " & sqlEnable
             MsgBox(SQLerr)
         End If
 
         ' The pickers' displayed text is stored as is. Doubling single quotes keeps each value
         ' inside its quoted literal; for example, O'Neil becomes O''Neil.
-        sqlSu = "UPDATE tbldefinesite SET timefrom = '" & dtTime.Text.Replace("'", "''") & "' , datefrom = '" & dtDate.Text.Replace("'", "''") & "' WHERE recid = " & CType(RecId, String)
-        RecCount = dbhelper.executeSQL(sqlSu)
+        sqlEnable = "UPDATE tbldefinesite SET timefrom = '" & dtTime.Text.Replace("'", "''") & "' , datefrom = '" & dtDate.Text.Replace("'", "''") & "' WHERE recid = " & CType(RecId, String)
+        RecCount = dbhelper.executeSQL(sqlEnable)
 
-        errSu = dbhelper.errorMessage
+        errEnable = dbhelper.errorMessage
 
-        If errSu <> "" Then
-            SQLerr = errSu & " " & sqlSu
+        If errEnable <> "" Then
+            SQLerr = errEnable & " " & sqlEnable
             MsgBox(SQLerr)
         End If
 
@@ -424,23 +424,23 @@ Partial Public Class ctrlSiteSetUp
     End Sub
 
     Private Sub DisplayMap()
-        Dim SiteMapFileName As clsReadFile = Nothing
-        Dim fileSize As Integer
+        Dim siteMapReader As clsReadFile = Nothing
+        Dim lastLineIndex As Integer
         Dim objDefineSite As New clsDefineSite
         Dim FileNameSiteMap As String
         Dim theFile() As String
 
         FileNameSiteMap = objDefineSite.MapFileName(CType(lblSiteRecid.Text, Integer))
 
-        SiteMapFileName = New clsReadFile(FileNameSiteMap)
+        siteMapReader = New clsReadFile(FileNameSiteMap)
         txtResults.Text = ""
-        theFile = SiteMapFileName.getFile()
+        theFile = siteMapReader.getFile()
         ' GetUpperBound gives the last index, not the count. A three-line file gives 2, a one-line
         ' file gives 0, and an empty array gives -1. So only files of two or more lines reach the
         ' text box.
-        fileSize = theFile.GetUpperBound(0)
+        lastLineIndex = theFile.GetUpperBound(0)
 
-        If fileSize > 0 Then
+        If lastLineIndex > 0 Then
             txtResults.Text = String.Join(vbCrLf, theFile)
         Else
             txtResults.Text = "File is empty"
@@ -452,22 +452,22 @@ Partial Public Class ctrlSiteSetUp
         Dim objDefineSite As New clsDefineSite
         Dim SiteMapFileName As String
         Dim FolderName As String
-        Dim Results As String
+        Dim validationResult As String
 
         SiteMapFileName = objDefineSite.SiteMapFileName(CType(lblSiteRecid.Text, Integer))
         FolderName = objDefineSite.OutputFolder(CType(lblSiteRecid.Text, Integer))
 
-        Dim clsValidateXML As New clsValidateXML()
-        Results = ""
+        Dim objValidateXML As New clsValidateXML()
+        validationResult = ""
         ' The folder and file name are joined with a backslash. For example, C:\out and
         ' sitemap.xml give C:\out\sitemap.xml. An empty result string means the file passed
         ' validation.
-        Results = clsValidateXML.validateXML(FolderName & "\" & SiteMapFileName)
+        validationResult = objValidateXML.validateXML(FolderName & "\" & SiteMapFileName)
 
-        If Results = "" Then
+        If validationResult = "" Then
             MessageBox.Show("Validate OK", "XML validation")
         Else
-            MessageBox.Show(Results, "XML validation")
+            MessageBox.Show(validationResult, "XML validation")
         End If
 
     End Sub
@@ -506,10 +506,7 @@ Partial Public Class ctrlSiteSetUp
             MessageBox.Show("Folder separator should be / character", "Warning")
         End If
 
-        Dim test As String
         If txtRemotePath.Text <> "" Then
-            test = txtRemotePath.Text.Substring(0, 1)
-
             If txtRemotePath.Text.Length > 0 Then
                 ' The path is normalised to start and end with "/". For example, htdocs becomes
                 ' /htdocs/, and a single "/" is left unchanged.
@@ -532,7 +529,7 @@ Partial Public Class ctrlSiteSetUp
         updateSiteMapLabel()
     End Sub
 
-    Private Sub txtSiteMapFileName_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtXMLSiteMapFileName.LostFocus
+    Private Sub txtXMLSiteMapFileName_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtXMLSiteMapFileName.LostFocus
         updateSiteMapLabel()
     End Sub
 
@@ -543,9 +540,9 @@ Partial Public Class ctrlSiteSetUp
     Private Sub displaySortCategories()
 
         Dim state As Boolean
-        Dim def As New clsDefineSite
+        Dim objDefineSite As New clsDefineSite
 
-        state = def.GetCategories(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        state = objDefineSite.GetCategories(Convert.ToInt16(lblSiteRecid.Text))
 
         txtSortCategories.Visible = state
         lblSortCategories.Visible = state
@@ -556,7 +553,7 @@ Partial Public Class ctrlSiteSetUp
         Dim objDefineSite As New clsDefineSite
         Dim state As Boolean
 
-        state = objDefineSite.GetNotify(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        state = objDefineSite.GetNotify(Convert.ToInt16(lblSiteRecid.Text))
         setNotify(state)
     End Sub
 
@@ -564,7 +561,7 @@ Partial Public Class ctrlSiteSetUp
         Dim objDefineSite As New clsDefineSite
         Dim state As Boolean
 
-        state = objDefineSite.GetFTP(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        state = objDefineSite.GetFTP(Convert.ToInt16(lblSiteRecid.Text))
         setHTMLRemotePath(state)
     End Sub
 
@@ -578,7 +575,7 @@ Partial Public Class ctrlSiteSetUp
         Dim filename As String
         Dim Result As String
 
-        filename = objDefineSite.SiteMapFileName(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        filename = objDefineSite.SiteMapFileName(Convert.ToInt16(lblSiteRecid.Text))
         Result = ""
 
         ' A trailing "/" is added only when missing. For example, abc with sitemap.xml gives
@@ -597,27 +594,27 @@ Partial Public Class ctrlSiteSetUp
 
     Private Sub chkUsePassive_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkUsePassive.Click
         'save to database
-        Dim sqlM As String
-        Dim errM As String = ""
+        Dim sqlPassive As String
+        Dim errPassive As String = ""
         Dim SQLerr As String
         Dim RecCount As Integer
 
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim MondayValue As String
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
+        Dim PassiveValue As String
 
         If chkUsePassive.CheckState Then
-            MondayValue = "1"
+            PassiveValue = "1"
         Else
-            MondayValue = "0"
+            PassiveValue = "0"
         End If
 
-        sqlM = "UPDATE tbldefinesite SET usepassive = " & MondayValue & " WHERE recid = " & CType(RecId, String)
-        RecCount = dbhelper.executeSQL(sqlM)
+        sqlPassive = "UPDATE tbldefinesite SET usepassive = " & PassiveValue & " WHERE recid = " & CType(RecId, String)
+        RecCount = dbhelper.executeSQL(sqlPassive)
 
-        errM = dbhelper.errorMessage
+        errPassive = dbhelper.errorMessage
 
-        If errM <> "" Then
-            SQLerr = errM & " " & sqlM
+        If errPassive <> "" Then
+            SQLerr = errPassive & " " & sqlPassive
             MsgBox(SQLerr)
         End If
 
@@ -628,27 +625,27 @@ Partial Public Class ctrlSiteSetUp
         ' fails.
         setCategories(chkCategories.CheckState)
         'save to database
-        Dim sqlM As String
-        Dim errM As String = ""
+        Dim sqlCategories As String
+        Dim errCategories As String = ""
         Dim SQLerr As String
         Dim RecCount As Integer
 
-        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim MondayValue As String
+        Dim RecId As Integer = Convert.ToInt16(txtRecId.Text)
+        Dim CategoriesValue As String
 
         If chkCategories.CheckState Then
-            MondayValue = "1"
+            CategoriesValue = "1"
         Else
-            MondayValue = "0"
+            CategoriesValue = "0"
         End If
 
-        sqlM = "UPDATE tbldefinesite SET categories = " & MondayValue & " WHERE recid = " & CType(RecId, String)
-        RecCount = dbhelper.executeSQL(sqlM)
+        sqlCategories = "UPDATE tbldefinesite SET categories = " & CategoriesValue & " WHERE recid = " & CType(RecId, String)
+        RecCount = dbhelper.executeSQL(sqlCategories)
 
-        errM = dbhelper.errorMessage
+        errCategories = dbhelper.errorMessage
 
-        If errM <> "" Then
-            SQLerr = errM & " " & sqlM
+        If errCategories <> "" Then
+            SQLerr = errCategories & " " & sqlCategories
             MsgBox(SQLerr)
         End If
 
@@ -665,12 +662,12 @@ Partial Public Class ctrlSiteSetUp
     End Sub
 
     Private Sub cmdFormat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFormat.Click
-        Dim formatLayout As New frmFormatLayout(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        Dim formatLayout As New frmFormatLayout(Convert.ToInt16(lblSiteRecid.Text))
         formatLayout.ShowDialog()
     End Sub
 
     Private Sub cmdOtherFormating_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOtherFormating.Click
-        Dim otherFormating As New frmOtherFormating(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        Dim otherFormating As New frmOtherFormating(Convert.ToInt16(lblSiteRecid.Text))
         otherFormating.ShowDialog()
     End Sub
 
@@ -703,20 +700,20 @@ Partial Public Class ctrlSiteSetUp
 
         Cursor.Current = Cursors.WaitCursor
 
-        Dim dbFTP As New clsFTP
+        Dim objFTP As New clsFTP
         ' Old HTML file rows for the site are cleared before the new map is created. A delete
         ' error is shown, but creation still goes ahead.
-        dbFTP.DeleteHTMLFilesInTable(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        objFTP.DeleteHTMLFilesInTable(Convert.ToInt16(lblSiteRecid.Text))
 
-        Dim checkErr As String = dbFTP.ErrorMessage
+        Dim checkErr As String = objFTP.ErrorMessage
         If checkErr <> "" Then
             MessageBox.Show("Error in deleting from table " & checkErr, "Message")
         End If
 
         Dim HTMLSiteMap As New clsHTMLSiteMap
-        HTMLSiteMap.CreateHTMLSiteMap(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        HTMLSiteMap.CreateHTMLSiteMap(Convert.ToInt16(lblSiteRecid.Text))
 
-        siteName = dbDefineSite.SiteName(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        siteName = dbDefineSite.SiteName(Convert.ToInt16(lblSiteRecid.Text))
         MessageBox.Show("HTML Site map created for '" & siteName & "'", "Message")
         Cursor.Current = Cursors.Default
     End Sub
@@ -724,22 +721,21 @@ Partial Public Class ctrlSiteSetUp
     Private Sub cmdFTPSiteMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFTPSiteMap.Click
 
         Dim SiteID As Integer
-        Dim ftpDB As clsDefineSite
+        Dim objDefineSite As clsDefineSite
         Dim dt As DataTable
         Dim SQLfiles As String
-        Dim dbFTP As clsFTP
+        Dim objFTP As clsFTP
         Dim i As Integer
         Dim resultStr As String
         Dim resultErr As String
         Dim fileToBeUploaded As String
 
-        SiteID = Convert.ToInt16(lblSiteRecid.Text.ToString)
-        ftpDB = New clsDefineSite
+        SiteID = Convert.ToInt16(lblSiteRecid.Text)
+        objDefineSite = New clsDefineSite
         resultErr = ""
-        dt = New DataTable
 
         Cursor.Current = Cursors.WaitCursor
-        dbFTP = New clsFTP
+        objFTP = New clsFTP
 
         ' With no host entered, nothing is read or uploaded.
         If txtHost.Text = "" Then
@@ -756,14 +752,14 @@ Partial Public Class ctrlSiteSetUp
 
                     ' The connection settings are copied from the form on every pass. Each file
                     ' uses the same values, read at the time of the click.
-                    dbFTP.ftpHost = txtHost.Text
-                    dbFTP.ftpPort = txtPort.Text
-                    dbFTP.HostDirectory = txtRemotePath.Text
-                    dbFTP.Username = txtUserName.Text
-                    dbFTP.Password = txtPassword.Text
-                    dbFTP.Domain = txtDomain.Text
-                    dbFTP.PassiveMode = chkUsePassive.Checked
-                    dbFTP.BandWidthReduction = 100 'so no delay added
+                    objFTP.ftpHost = txtHost.Text
+                    objFTP.ftpPort = txtPort.Text
+                    objFTP.HostDirectory = txtRemotePath.Text
+                    objFTP.Username = txtUserName.Text
+                    objFTP.Password = txtPassword.Text
+                    objFTP.Domain = txtDomain.Text
+                    objFTP.PassiveMode = chkUsePassive.Checked
+                    objFTP.BandWidthReduction = 100 'so no delay added
 
                     If IsDBNull(dt.Rows(i)("filename")) Then
                         fileToBeUploaded = ""
@@ -779,21 +775,21 @@ Partial Public Class ctrlSiteSetUp
                     Else
                         ' Each XML file is checked before its upload. The messages give the limits
                         ' as 10 MB and 50,000 lines.
-                        Dim tooBig As New clsCheckFile(fileToBeUploaded)
-                        If tooBig.isFileSize = False Then
+                        Dim fileCheck As New clsCheckFile(fileToBeUploaded)
+                        If fileCheck.isFileSize = False Then
                             MessageBox.Show("Error - XML Site map file size is more than 10Mbytes, FTP aborted", "Error")
                             ' Leaving here stops the remaining files. Files already sent stay on
                             ' the server, and the last FTP time is not updated.
                             Exit Sub
                         End If
 
-                        If tooBig.isNoOfLines = False Then
+                        If fileCheck.isNoOfLines = False Then
                             MessageBox.Show("Error - Number of lines in XML site map file is more than 50,000, FTP aborted", "Error")
                             Exit Sub
                         End If
 
-                        dbFTP.FullLocalFilename = fileToBeUploaded
-                        resultStr = dbFTP.UploadFile
+                        objFTP.FullLocalFilename = fileToBeUploaded
+                        resultStr = objFTP.UploadFile
 
                     End If
                     ' Only the last non-empty result is kept. If files A and C fail and B
@@ -807,7 +803,7 @@ Partial Public Class ctrlSiteSetUp
                 ' The last FTP time is recorded only when every file returned an empty result.
                 If resultErr = "" Then
                     MessageBox.Show("Uploaded with no errors", "FTP Upload")
-                    ftpDB.UpdateLastFTP(SiteID)
+                    objDefineSite.UpdateLastFTP(SiteID)
                 Else
                     MessageBox.Show(resultErr, "FTP Upload")
                 End If
@@ -828,7 +824,7 @@ Partial Public Class ctrlSiteSetUp
 
     Private Sub cmdPingSearchURLs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPingSearchURLs.Click
         Dim ping As clsPing
-        Dim ftpDB As clsDefineSite
+        Dim objDefineSite As clsDefineSite
 
         Dim intState As New clsInternetState
         Dim MapIsInternetAvailable As Boolean
@@ -843,13 +839,13 @@ Partial Public Class ctrlSiteSetUp
         End If
         Cursor.Current = Cursors.WaitCursor
         ping = New clsPing
-        ping.PingAll(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        ping.PingAll(Convert.ToInt16(lblSiteRecid.Text))
         ' This message and the last ping update follow once PingAll returns, whatever results it
         ' had.
         MessageBox.Show("URL has been submitted to search engines", "Search engine submission")
 
-        ftpDB = New clsDefineSite
-        ftpDB.UpdateLastPing(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        objDefineSite = New clsDefineSite
+        objDefineSite.UpdateLastPing(Convert.ToInt16(lblSiteRecid.Text))
 
         Cursor.Current = Cursors.Default
 
@@ -870,22 +866,21 @@ Partial Public Class ctrlSiteSetUp
     Private Sub cmdFTPHTMLSiteMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFTPHTMLSiteMap.Click
 
         Dim SiteID As Integer
-        Dim ftpDB As clsDefineSite
+        Dim objDefineSite As clsDefineSite
         Dim dt As DataTable
         Dim SQLfiles As String
-        Dim dbFTP As clsFTP
+        Dim objFTP As clsFTP
         Dim i As Integer
         Dim resultStr As String
         Dim resultErr As String
         Dim fileToBeUploaded As String
 
-        SiteID = Convert.ToInt16(lblSiteRecid.Text.ToString)
-        ftpDB = New clsDefineSite
+        SiteID = Convert.ToInt16(lblSiteRecid.Text)
+        objDefineSite = New clsDefineSite
         resultErr = ""
-        dt = New DataTable
 
         Cursor.Current = Cursors.WaitCursor
-        dbFTP = New clsFTP
+        objFTP = New clsFTP
 
         If txtHost.Text = "" Then
             MessageBox.Show("Host name not entered", "FTP Upload")
@@ -899,14 +894,14 @@ Partial Public Class ctrlSiteSetUp
             If dt.Rows.Count > 0 Then
                 For i = 0 To dt.Rows.Count - 1
 
-                    dbFTP.ftpHost = txtHost.Text
-                    dbFTP.ftpPort = txtPort.Text
-                    dbFTP.HostDirectory = txtHTMLRemotePath.Text
-                    dbFTP.Username = txtUserName.Text
-                    dbFTP.Password = txtPassword.Text
-                    dbFTP.Domain = txtDomain.Text
-                    dbFTP.PassiveMode = chkUsePassive.Checked
-                    dbFTP.BandWidthReduction = 100 'so no delay added
+                    objFTP.ftpHost = txtHost.Text
+                    objFTP.ftpPort = txtPort.Text
+                    objFTP.HostDirectory = txtHTMLRemotePath.Text
+                    objFTP.Username = txtUserName.Text
+                    objFTP.Password = txtPassword.Text
+                    objFTP.Domain = txtDomain.Text
+                    objFTP.PassiveMode = chkUsePassive.Checked
+                    objFTP.BandWidthReduction = 100 'so no delay added
 
                     If IsDBNull(dt.Rows(i)("filename")) Then
                         fileToBeUploaded = ""
@@ -918,8 +913,8 @@ Partial Public Class ctrlSiteSetUp
                         resultStr = "No local filename found"
 
                     Else
-                        dbFTP.FullLocalFilename = fileToBeUploaded
-                        resultStr = dbFTP.UploadFile
+                        objFTP.FullLocalFilename = fileToBeUploaded
+                        resultStr = objFTP.UploadFile
 
                     End If
                     If resultStr <> "" Then
@@ -930,7 +925,7 @@ Partial Public Class ctrlSiteSetUp
 
                 If resultErr = "" Then
                     MessageBox.Show("Uploaded with no errors", "FTP Upload")
-                    ftpDB.UpdateLastFTP(SiteID)
+                    objDefineSite.UpdateLastFTP(SiteID)
                 Else
                     MessageBox.Show(resultErr, "FTP Upload Error")
                 End If
@@ -945,7 +940,7 @@ Partial Public Class ctrlSiteSetUp
 
     Private Sub cmdFolderAlias_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFolderAlias.Click
 
-        Dim folderAlias As New frmFolderAlias(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        Dim folderAlias As New frmFolderAlias(Convert.ToInt16(lblSiteRecid.Text))
 
         folderAlias.ShowDialog()
 

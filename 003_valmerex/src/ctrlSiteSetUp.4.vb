@@ -10,30 +10,30 @@ Partial Public Class ctrlSiteSetUp
     ''' before any database work starts.
     ''' </summary>
     Private Sub cmdXMLSiteMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdXMLSiteMap.Click
-        Dim clsFTP As clsFTP
-        Dim clsSite As New clsDefineSite
-        Dim clsXMLSitemap As clsXMLSiteMap
+        Dim objFTP As clsFTP
+        Dim objSite As New clsDefineSite
+        Dim objXMLSiteMap As clsXMLSiteMap
         Dim strError As String = ""
 
         Cursor.Current = Cursors.WaitCursor
 
         'first delete files from table
-        clsFTP = New clsFTP
+        objFTP = New clsFTP
         ' Stored XML file rows for the site are deleted before the new sitemap is built. A delete
         ' error is shown, but the sitemap is still created.
-        clsFTP.DeleteXMLFilesInTable(Convert.ToInt16(lblSiteRecid.Text.ToString))
-        strError = clsFTP.ErrorMessage
+        objFTP.DeleteXMLFilesInTable(Convert.ToInt16(lblSiteRecid.Text))
+        strError = objFTP.ErrorMessage
         If strError <> "" Then
             MessageBox.Show("Error in deleting from table " & strError, "Message")
         End If
 
         ' Next create sitemap
-        clsXMLSitemap = New clsXMLSiteMap
-        clsXMLSitemap.CreateXMLSiteMap(Convert.ToInt16(lblSiteRecid.Text.ToString))
-        strError = clsXMLSitemap.getError()
+        objXMLSiteMap = New clsXMLSiteMap
+        objXMLSiteMap.CreateXMLSiteMap(Convert.ToInt16(lblSiteRecid.Text))
+        strError = objXMLSiteMap.getError()
         ' The site name is looked up whether or not creation failed, so both the success and the
         ' error message can name the site.
-        Dim strSiteName As String = clsSite.SiteName(Convert.ToInt16(lblSiteRecid.Text.ToString))
+        Dim strSiteName As String = objSite.SiteName(Convert.ToInt16(lblSiteRecid.Text))
         If strError = "" Then
             MessageBox.Show("XML Site map created for '" & strSiteName & "'", "Message")
         Else
@@ -81,33 +81,33 @@ Partial Public Class ctrlSiteSetUp
     ''' </summary>
     Private Sub radDescriptionHyperLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radDescriptionHyperLink.Click
         Dim intRows As Integer
-        Dim i As Integer
+        Dim intRecId As Integer
         Dim strErr As String = ""
         ' The value is stored in an Integer but converted through Int16, so ids above 32767 throw
         ' OverflowException.
-        i = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim strSql As String = "UPDATE tbldefinesite SET titlehyperlink = 0 WHERE recid = " & i
+        intRecId = Convert.ToInt16(txtRecId.Text)
+        Dim strSql As String = "UPDATE tbldefinesite SET titlehyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET descriptionhyperlink = 1 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET descriptionhyperlink = 1 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET urlhyperlink = 0 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET urlhyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET extracthyperlink = 0 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET extracthyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
@@ -124,31 +124,31 @@ Partial Public Class ctrlSiteSetUp
     ''' </summary>
     Private Sub radExtractHyperLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radExtractHyperLink.Click
         Dim intRows As Integer
-        Dim i As Integer
+        Dim intRecId As Integer
         Dim strErr As String = ""
-        i = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim strSql As String = "UPDATE tbldefinesite SET titlehyperlink = 0 WHERE recid = " & i
+        intRecId = Convert.ToInt16(txtRecId.Text)
+        Dim strSql As String = "UPDATE tbldefinesite SET titlehyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET descriptionhyperlink = 0 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET descriptionhyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET urlhyperlink = 0 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET urlhyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET extracthyperlink = 1 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET extracthyperlink = 1 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
@@ -164,31 +164,31 @@ Partial Public Class ctrlSiteSetUp
     ''' </summary>
     Private Sub radTitleHyperLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radTitleHyperLink.Click
         Dim intRows As Integer
-        Dim i As Integer
+        Dim intRecId As Integer
         Dim strErr As String = ""
-        i = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim strSql As String = "UPDATE tbldefinesite SET titlehyperlink = 1 WHERE recid = " & i
+        intRecId = Convert.ToInt16(txtRecId.Text)
+        Dim strSql As String = "UPDATE tbldefinesite SET titlehyperlink = 1 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET descriptionhyperlink = 0 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET descriptionhyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET urlhyperlink = 0 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET urlhyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET extracthyperlink = 0 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET extracthyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
@@ -204,31 +204,31 @@ Partial Public Class ctrlSiteSetUp
     ''' </summary>
     Private Sub radURLHyperLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radURLHyperLink.Click
         Dim intRows As Integer
-        Dim i As Integer
+        Dim intRecId As Integer
         Dim strErr As String = ""
-        i = Convert.ToInt16(txtRecId.Text.ToString)
-        Dim strSql As String = "UPDATE tbldefinesite SET titlehyperlink = 0 WHERE recid = " & i
+        intRecId = Convert.ToInt16(txtRecId.Text)
+        Dim strSql As String = "UPDATE tbldefinesite SET titlehyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET descriptionhyperlink = 0 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET descriptionhyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET urlhyperlink = 1 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET urlhyperlink = 1 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
             MsgBox(strErr & " " & strSql)
         End If
 
-        strSql = "UPDATE tbldefinesite SET extracthyperlink = 0 WHERE recid = " & i
+        strSql = "UPDATE tbldefinesite SET extracthyperlink = 0 WHERE recid = " & intRecId
         intRows = dbHelper.ExecuteSQL(strSql)
         strErr = dbHelper.errorMessage
         If strErr <> "" Then
@@ -244,7 +244,6 @@ Partial Public Class ctrlSiteSetUp
     ''' also drops the current sort selection.
     ''' </summary>
     Private Sub txtLayout_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtLayout.TextChanged
-        Dim strOldValue As String = ""
         Dim strNewValue As String = ""
 
         ' First make in invisible

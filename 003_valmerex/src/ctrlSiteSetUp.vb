@@ -1,7 +1,7 @@
-Imports document2Text.document2Text
-Imports DotNetPDFConvert
+Imports document2Text
+Imports dotnetpdfbox
 Imports dotNetConvert
-Imports com.pdfbox.ui
+Imports org.pdfbox
 
 
 

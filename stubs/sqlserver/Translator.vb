@@ -32,7 +32,7 @@ Public Module Translator
 
     ' A string literal, or a comment (dropped).
     Private ReadOnly Literal As New Regex("--[^\n]*|(?:(?<!\w)N)?'(?:[^']|'')*'")
-    Private ReadOnly Convert As New Regex("\bCONVERT\s*\(\s*N?(?:VAR)?CHAR\s*\(\s*\d+\s*\)\s*,\s*GETDATE\s*\(\s*\)\s*,\s*(\d+)\s*\)", RegexOptions.IgnoreCase)
+    Private ReadOnly ConvertGetDate As New Regex("\bCONVERT\s*\(\s*N?(?:VAR)?CHAR\s*\(\s*\d+\s*\)\s*,\s*GETDATE\s*\(\s*\)\s*,\s*(\d+)\s*\)", RegexOptions.IgnoreCase)
 
     ' Splits a batch into SQLite statements: at ";" and before a SET option glued to the end of
     ' a statement.
@@ -46,7 +46,7 @@ Public Module Translator
         Dim result As New List(Of String)
         For Each part As String In Regex.Split(masked, ";|(?=\bSET\s+\w+\s+(?:ON|OFF)\b)", RegexOptions.IgnoreCase)
             If part.Trim() = "" Then Continue For
-            part = Convert.Replace(part, Function(m) "strftime('" & Styles(m.Groups(1).Value) & "','now','localtime')")
+            part = ConvertGetDate.Replace(part, Function(m) "strftime('" & Styles(m.Groups(1).Value) & "','now','localtime')")
             For i As Integer = 0 To Rules.GetLength(0) - 1
                 part = Regex.Replace(part, Rules(i, 0), Rules(i, 1), RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             Next

@@ -23,22 +23,21 @@ Public Class clsReadFile
         Dim lineOfFile As String
         Dim index As Integer
         Dim num As Integer
-        Dim strLine As String = ""
 
         Dim arrFile(0) As String
         ' Load file and store elements in array.
         Try
             ' Assign file to reader.
-            Dim objReader1 As New System.IO.StreamReader(m_strFilename)
+            Dim objCountReader As New System.IO.StreamReader(m_strFilename)
             num = 0
             Do
                 ' Read each line from the file
-                lineOfFile = objReader1.ReadLine()
+                lineOfFile = objCountReader.ReadLine()
                 ' num also counts the final ReadLine that returns Nothing, so it ends one above
                 ' the line count.
                 num = num + 1
             Loop Until lineOfFile Is Nothing
-            objReader1.Close()
+            objCountReader.Close()
 
             Dim objReader As New System.IO.StreamReader(m_strFilename)
             ReDim arrFile(num)
@@ -46,7 +45,6 @@ Public Class clsReadFile
             Do
                 ' Read each line from the file
                 lineOfFile = objReader.ReadLine()
-                strLine += lineOfFile
                 arrFile(index) = lineOfFile
                 index = index + 1
             Loop Until lineOfFile Is Nothing
